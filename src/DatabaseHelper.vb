@@ -4,7 +4,6 @@ Imports MySql.Data.MySqlClient
 Imports System.Text.RegularExpressions
 Imports System.Management
 Imports System.Data.OleDb
-Imports System.Windows.Forms.ComboBox
 
 ''' <summary>
 ''' Holds the shared MySQL connection and the licence and session flags that the rest of the program
@@ -125,8 +124,8 @@ Module DatabaseHelper
         Try
             SessionState.attente()
             Dim i As Integer
-            If Form1.LV1.Items.Count > 0 Then
-                Form1.LV1.Items.Clear()
+            If Form1.CategoryList.Items.Count > 0 Then
+                Form1.CategoryList.Items.Clear()
             End If
             If Form1.LVdept.Items.Count > 0 Then
                 Form1.LVdept.Items.Clear()
@@ -139,13 +138,13 @@ Module DatabaseHelper
             Dim cmd As MySqlCommand = New MySqlCommand(SessionState.query, conn)
             Dim read As MySqlDataReader = cmd.ExecuteReader
             While read.Read
-                Form1.LV1.Items.Add(read.GetString(0))
+                Form1.CategoryList.Items.Add(read.GetString(0))
                 ' i is the index of the row just added, so the "1" subitem lands on it; this
-                ' relies on LV1 having been cleared above so indices start at 0.
-                Form1.LV1.Items(i).SubItems.Add("1")
+                ' relies on CategoryList having been cleared above so indices start at 0.
+                Form1.CategoryList.Items(i).SubItems.Add("1")
                 i += 1
             End While
-            Form1.LV1.Columns(0).Text = i & " rubriques"
+            Form1.CategoryList.Columns(0).Text = i & " rubriques"
             read.Close()
             read = Nothing
             ' Category count, equal to the number of rows loaded.
@@ -259,14 +258,14 @@ Module DatabaseHelper
                 read.Close()
                 read = Nothing
                 ' Runs even when the key was found but is disabled; with several rows, only the
-                ' last message remains in lblnb.
+                ' last message remains in CountLabel.
                 SessionState.query = "SELECT message FROM messages WHERE logiciel = 'MAGISTER'"
                 Dim cmd2 As MySqlCommand = New MySqlCommand(SessionState.query, conn)
                 Dim read2 As MySqlDataReader = cmd2.ExecuteReader
                 If read2.HasRows Then
                     While read2.Read
-                        Form1.lblnb.Visible = True
-                        Form1.lblnb.Text = "Etat du service: " + Format(Now, "dd/MM/yyyy") + " " + read2.GetString(0).ToString
+                        Form1.CountLabel.Visible = True
+                        Form1.CountLabel.Text = "Etat du service: " + Format(Now, "dd/MM/yyyy") + " " + read2.GetString(0).ToString
                     End While
                 End If
                 read2.Close()
@@ -334,6 +333,15 @@ Module DatabaseHelper
         End While
         CalculateOccurenceNumber = oCount
     End Function
+    ''' <summary>
+    ''' Opens the shared conn with the connection string of the config file, unless it is open.
+    ''' </summary>
+    Public Sub ConnectDatabase()
+        If conn.State <> ConnectionState.Open Then
+            conn.ConnectionString = Configuration.ConfigurationManager.ConnectionStrings("magister").ConnectionString
+            conn.Open()
+        End If
+    End Sub
     ''' <summary>
     ''' Only a MySqlException from Close is swallowed; any other exception propagates.
     ''' </summary>

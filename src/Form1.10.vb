@@ -12,7 +12,7 @@ Partial Public Class Form1
     ''' and is refused outright when licence is false. Items are cleared first so that countitem,
     ''' counted from zero, is always the index of the row just added.
     ''' </summary>
-    Private Sub btimport_Click(sender As Object, e As EventArgs)
+    Private Sub btimport_Click(sender As Object, e As EventArgs) Handles btimport.Click
         If licence Then
             Btndoubl.Visible = True
             LVresults.Items.Clear()
@@ -473,7 +473,7 @@ Partial Public Class Form1
         repere = e.ItemIndex
     End Sub
 
-    Private Sub chkinside_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkinside_CheckedChanged(sender As Object, e As EventArgs) Handles chkinside.CheckedChanged
         SaveSetting("Magister", "Options", "inside", chkinside.Checked)
     End Sub
 

@@ -270,7 +270,7 @@ Partial Public Class Form1
             ' The map always opens, geocoded or not, on the full address plus France, with spaces
             ' turned into plus signs.
             gps.Show()
-            gps.WBG.Navigate("http://maps.google.com/maps?q=" & Replace(adresse, " ", "+"))
+            gps.Browser.Navigate("http://maps.google.com/maps?q=" & Replace(adresse, " ", "+"))
 
         End If
     End Sub
@@ -404,6 +404,14 @@ Partial Public Class Form1
     Private Sub Form1_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize
         ' Lays out the results area again each time the form is resized.
         tailleresults()
+    End Sub
+
+    ''' <summary>
+    ''' Fits the results list to its tab, keeping its left and top margins.
+    ''' </summary>
+    Private Sub tailleresults()
+        LVresults.Width = TabPage2.ClientSize.Width - 2 * LVresults.Left
+        LVresults.Height = TabPage2.ClientSize.Height - LVresults.Top - 8
     End Sub
 
     'Form remplace la méthode Dispose pour nettoyer la liste des composants.

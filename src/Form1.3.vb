@@ -698,7 +698,7 @@ Partial Public Class Form1
   End Sub
 
   '_________________________________________________________________________________________________________________________
-  Private Sub Button1_Click(sender As Object, e As EventArgs)
+  Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
     recherchemot()
   End Sub
   '_________________________________________________________________________________________________________________________

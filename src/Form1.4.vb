@@ -101,6 +101,25 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
+    ''' All-categories toggle: from TOUS every category is unchecked and the list is disabled, so
+    ''' the search runs on all categories; from AUCUN the list comes back as decocherrubriques
+    ''' leaves it.
+    ''' </summary>
+    Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click
+        If Button5.Text = "TOUS" Then
+            resetlist = True
+            For i As Integer = 0 To CategoryList.Items.Count - 1
+                CategoryList.Items(i).Checked = False
+            Next
+            resetlist = False
+            CategoryList.Enabled = False
+            Button5.Text = "AUCUN"
+        Else
+            decocherrubriques()
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Unchecks every category and restores the list to name order. resetlist stays True for the
     ''' whole loop so the ItemCheck handler ignores these programmatic changes.
     ''' </summary>
@@ -412,10 +431,9 @@ Partial Public Class Form1
 #Region "exports"
 
     ''' <summary>
-    ''' Loads remembered values into a tab's controls each time that tab is selected. It has no
-    ''' Handles clause, so it runs only if attached with AddHandler.
+    ''' Loads remembered values into a tab's controls each time that tab is selected.
     ''' </summary>
-    Private Sub TabControl1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TabControl1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
         Select Case TabControl1.SelectedIndex
             Case 0
             Case 1

@@ -356,6 +356,18 @@ Private Sub btmail_Click(ByVal sender As System.Object, ByVal e As System.EventA
     End If
 End Sub
 
+Private Sub txtrechtel_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtrechtel.KeyDown
+    If e.KeyCode = Keys.Enter Then bttel_Click(sender, e)
+End Sub
+
+Private Sub txtrechfax_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtrechfax.KeyDown
+    If e.KeyCode = Keys.Enter Then btfax_Click(sender, e)
+End Sub
+
+Private Sub txtrechmail_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtrechmail.KeyDown
+    If e.KeyCode = Keys.Enter Then btmail_Click(sender, e)
+End Sub
+
 
 Private Sub txtcprech_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs)
     ' Clears the field only when it still holds exactly the sample text, so anything the user
@@ -376,6 +388,10 @@ Private Sub txtcprech_KeyDown(ByVal sender As System.Object, ByVal e As System.W
     For y = 0 To LVREG.Items.Count - 1
         LVREG.Items(y).Checked = False
     Next
+End Sub
+
+Private Sub Button24_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button24.Click
+    MsgBox("Entrez des codes postaux ou leurs débuts séparés par des ; (6 au maximum)" & vbCrLf & "exemple: 75008;441;56000")
 End Sub
 
 

@@ -44,7 +44,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub Button12_Click_1(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub Button12_Click_1(ByVal sender As Object, ByVal e As EventArgs) Handles Button12.Click
         txtcprech.Text = ""
     End Sub
 
@@ -73,7 +73,7 @@ Partial Public Class Form1
         txtcprech.Text = ""
     End Sub
 
-    Private Sub FrançaisToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub FrançaisToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles FrançaisToolStripMenuItem.Click
         EnglishToolStripMenuItem.Checked = False
         FrançaisToolStripMenuItem.Checked = True
         中文ToolStripMenuItem.Checked = False
@@ -83,7 +83,7 @@ Partial Public Class Form1
         ChangeLanguage("fr-FR")
     End Sub
 
-    Private Sub EnglishToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub EnglishToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles EnglishToolStripMenuItem.Click
         FrançaisToolStripMenuItem.Checked = False
         EnglishToolStripMenuItem.Checked = True
         中文ToolStripMenuItem.Checked = False
@@ -91,7 +91,7 @@ Partial Public Class Form1
         ChangeLanguage("en-US")
     End Sub
 
-    Private Sub 中文ToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub 中文ToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles 中文ToolStripMenuItem.Click
         FrançaisToolStripMenuItem.Checked = False
         EnglishToolStripMenuItem.Checked = False
         中文ToolStripMenuItem.Checked = True
@@ -116,7 +116,7 @@ Partial Public Class Form1
     ''' Without a licence the first click disables the source box, after which it takes no more
     ''' input.
     ''' </summary>
-    Private Sub fichiertxt_MouseDown(sender As Object, e As MouseEventArgs)
+    Private Sub fichiertxt_MouseDown(sender As Object, e As MouseEventArgs) Handles fichiertxt.MouseDown
         If licence = False Then
             MsgBox("Vous devez activer la licence")
             fichiertxt.Enabled = False
@@ -185,11 +185,11 @@ Partial Public Class Form1
     ''' <summary>
     ''' Runs on a pool thread, so comptage only fills the shared values and touches no control.
     ''' </summary>
-    Private Sub BackgroundWorker1_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+    Private Sub BackgroundWorker1_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
         comptage()
     End Sub
 
-    Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
+    Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
         ' This handler runs back on the UI thread, so the labels can be set here; any language
         ' other than the three handled shows the French wording.
         Select Case DatabaseHelper.lang
@@ -239,7 +239,7 @@ Partial Public Class Form1
     ''' fields is saved as the AutoText entry MyLabelLayout, Word's label feature lays that entry
     ''' out for the chosen model, and the merge fills a new document from the source file.
     ''' </summary>
-    Private Sub Button4_Click(sender As Object, e As EventArgs)
+    Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
         If listavery.SelectedItems.Count = 0 Then
             MsgBox("Choisissez un modèle")
         ElseIf SessionState.fichier.Length = 0 Then
@@ -343,7 +343,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub Button2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button2.Click
         Dim fichier As New OpenFileDialog()
         With fichier
             .Filter = "Types fichiers (*.csv;*.txt;*.xls;*.xlsx)|*.csv;*.txt;*.xls;*.xlsx|All Files (*.*)|*.*"
@@ -359,7 +359,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub fichiertxt_TextChanged(sender As Object, e As EventArgs)
+    Private Sub fichiertxt_TextChanged(sender As Object, e As EventArgs) Handles fichiertxt.TextChanged
         ' Every change to the box, typed or set by Button2_Click, overwrites the stored path, so a
         ' half-typed path is saved as it stands.
         SessionState.fichier = fichiertxt.Text

@@ -9,7 +9,7 @@ Partial Public Class Form1
 
     ' procedures pour EXPORT EXCEL !!!! (Office 2007 ou 2010)
 
-    Private Sub Button14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button14.Click
 
         Dim chien As String
 
@@ -201,7 +201,7 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Sub listavery_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub listavery_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles listavery.SelectedIndexChanged
         ' SaveSetting writes the index under the Magister/options/etiq registry value for the
         ' current user; -1 is stored when nothing is selected.
         SaveSetting("Magister", "options", "etiq", listavery.SelectedIndex)
@@ -213,7 +213,7 @@ Partial Public Class Form1
     ''' of merge fields indented 8 cm, then the date and blank lines. The source is attached by file
     ''' extension, the merge is run into a new document, and the template is closed without saving.
     ''' </summary>
-    Private Sub Button15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button15.Click
 
         If SessionState.fichier.Length = 0 Then
             MsgBox("Choisissez un fichier source")

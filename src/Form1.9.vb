@@ -17,7 +17,7 @@ Partial Public Class Form1
     ''' address fields are inserted at an 8 cm indent, and the merge runs into a new document before
     ''' the source document is closed unsaved. Any exception is logged through error_rapport.
     ''' </summary>
-    Private Sub Button17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button17.Click
 
         If SessionState.fichier.Length = 0 Then
             MsgBox("Choisissez un fichier source")
@@ -170,7 +170,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub btnchamp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnchamp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnchamp.Click
 
         ' Inserts a placeholder at the caret. For example, with cbchamps showing NOM and the caret
         ' at index 6, "{NOM}" is spliced in at index 6 of messtxt.
@@ -178,7 +178,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub btnsauve_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnsauve_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnsauve.Click
 
         ' SaveSetting writes to the per-user VB registry area under application Magister, section
         ' Options. The same key names are used by the other handlers in this form.
@@ -216,6 +216,32 @@ Partial Public Class Form1
 
         ' The mail document path is persisted on losing focus in the same way as the subject.
         SaveSetting("Magister", "Options", "docmail", textdocmail.Text)
+
+    End Sub
+
+    Private Sub messtxt_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles messtxt.LostFocus
+
+        SaveSetting("Magister", "Options", "mess", messtxt.Text)
+
+    End Sub
+
+    Private Sub messtxt_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles messtxt.TextChanged
+
+        ' In HTML mode the preview shows the message as a page.
+        If RadioButton2.Checked Then WebBrowser2.DocumentText = messtxt.Text
+
+    End Sub
+
+    Private Sub RadioButton2_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButton2.CheckedChanged
+
+        If RadioButton2.Checked Then
+            SaveSetting("Magister", "Options", "mode", "html")
+            WebBrowser2.DocumentText = messtxt.Text
+        Else
+            SaveSetting("Magister", "Options", "mode", "texte")
+        End If
+        lblhtml.Visible = RadioButton2.Checked
+        WebBrowser2.Visible = RadioButton2.Checked
 
     End Sub
 
@@ -479,7 +505,7 @@ Partial Public Class Form1
 
     End Function
 
-    Private Sub btnstop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnstop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnstop.Click
 
         ' Clearing envoi is the only stop signal. The button hides itself until something shows it
         ' again.
@@ -489,7 +515,142 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub Button22_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    ''' <summary>
+    ''' Sends the mailing, one personalised mail to each checked row whose mail column holds an "@".
+    ''' The return codes of Send1/Send2 decide: "5.1." (unknown recipient) removes the address
+    ''' with delmail, any other failure is counted as refused. Without a licence at most 5 mails go
+    ''' out.
+    ''' </summary>
+    Private Sub Button25_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button25.Click
+
+        If controlemailing() = False Then Exit Sub
+        Dim total As Integer = LVresults.CheckedItems.Count
+        Dim n, envoyes, ignores, refuses As Integer
+        Dim adresse As String
+        envoi = True
+        btnstop.Visible = True
+        For Each ligne As ListViewItem In LVresults.CheckedItems
+            n = n + 1
+            ' btnstop_Click clears envoi; Delay pumps the messages that let it run.
+            If envoi = False Then Exit For
+            adresse = Trim(ligne.SubItems(7).Text)
+            If InStr(adresse, "@") = 0 Then Continue For
+            If licence = False And envoyes = 5 Then
+                MsgBox("Limité à 5 enregistrements")
+                Exit For
+            End If
+            ' chkrows and insertrows work on the Access campaign file (campagnes.accdb).
+            If chkdays.Checked And chkrows(adresse) Then
+                ignores = ignores + 1
+                Continue For
+            End If
+            If envoyes + refuses > 0 Then Delay(Val(txtsec.Text))
+            txtencours.Text = n & " / " & total & " : " & adresse
+            lesujet.Text = personnalise(txtsujet.Text, ligne)
+            lemessage.Text = personnalise(messtxt.Text, ligne)
+            Select Case envoimail(adresse, lesujet.Text, lemessage.Text)
+                Case "True"
+                    envoyes = envoyes + 1
+                    insertrows(txtsujet.Text, adresse)
+                Case "5.1."
+                    delmail(adresse)
+                    refuses = refuses + 1
+                Case Else
+                    refuses = refuses + 1
+            End Select
+        Next
+        envoi = False
+        btnstop.Visible = False
+        If licence = True Then
+            ConnectDatabase()
+            Dim cmd As New MySql.Data.MySqlClient.MySqlCommand("UPDATE magister SET compteur = compteur + @nbre WHERE auth = @cle", conn)
+            cmd.Parameters.AddWithValue("@nbre", nbrefiches)
+            cmd.Parameters.AddWithValue("@cle", lacle)
+            cmd.ExecuteNonQuery()
+            stats("mailing")
+            DisconnectDatabase()
+        End If
+        MsgBox(envoyes & " mails envoyés, " & ignores & " ignorés, " & refuses & " refusés")
+
+    End Sub
+
+    ''' <summary>
+    ''' Sends the message once to the sender's own address, filled from the first checked row.
+    ''' </summary>
+    Private Sub Button26_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button26.Click
+
+        If controlemailing() = False Then Exit Sub
+        lesujet.Text = personnalise(txtsujet.Text, LVresults.CheckedItems(0))
+        lemessage.Text = personnalise(messtxt.Text, LVresults.CheckedItems(0))
+        If envoimail(txtexp.Text, lesujet.Text, lemessage.Text) = "True" Then
+            MsgBox("Mail de test envoyé à " & txtexp.Text)
+        Else
+            MsgBox("Le mail de test n'est pas parti")
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' The checks of the mailing tab, in the order of the fax send's; each failure says what to
+    ''' correct and gives False.
+    ''' </summary>
+    Private Function controlemailing() As Boolean
+
+        If LVresults.Items.Count = 0 Then
+            MsgBox("Vous devez auparavant faire une sélection(onglet Gestion)")
+            TabControl1.SelectedIndex = 0
+            Return False
+        End If
+        If LVresults.CheckedItems.Count = 0 Then
+            MsgBox("Vous n'avez rien coché")
+            TabControl1.SelectedIndex = 0
+            Return False
+        End If
+        If txtserv.Text.Length = 0 Then
+            MsgBox("choisissez un serveur smtp")
+            txtserv.Focus()
+            Return False
+        End If
+        If InStr(txtexp.Text, "@") = 0 Then
+            MsgBox("Entrez votre mail d'expéditeur")
+            txtexp.Focus()
+            Return False
+        End If
+        If textdocmail.Text.Length > 0 And System.IO.File.Exists(textdocmail.Text) = False Then
+            MsgBox("Vérifier le chemin du fichier attaché")
+            textdocmail.Focus()
+            Return False
+        End If
+        Return True
+
+    End Function
+
+    ''' <summary>
+    ''' Replaces each {COLUMN} placeholder with the row's cell of that column, e.g. {NOM}.
+    ''' </summary>
+    Private Function personnalise(ByVal texte As String, ByVal ligne As ListViewItem) As String
+
+        For c As Integer = 0 To Math.Min(LVresults.Columns.Count, ligne.SubItems.Count) - 1
+            texte = Replace(texte, "{" & LVresults.Columns(c).Text & "}", ligne.SubItems(c).Text)
+        Next
+        Return texte
+
+    End Function
+
+    ''' <summary>
+    ''' Sends one mail from txtexp, with the file of textdocmail attached when it names one, and
+    ''' returns the code of Send1/Send2.
+    ''' </summary>
+    Private Function envoimail(ByVal adresse As String, ByVal sujet As String, ByVal corps As String) As String
+
+        If textdocmail.Text.Length > 0 Then
+            Return New Mail(txtexp.Text, txtexp.Text, adresse, adresse, sujet, corps, textdocmail.Text, RadioButton2.Checked).Send1()
+        End If
+        Return New Mails(txtexp.Text, txtexp.Text, adresse, adresse, sujet, corps, RadioButton2.Checked).Send2()
+
+    End Function
+
+    Private Sub Button22_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button22.Click
 
         ' Height above 100 is read as expanded. The panel toggles between 82 and 147 pixels, and
         ' the button icon swaps to match.
@@ -503,7 +664,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub chkdays_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkdays_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkdays.CheckedChanged
 
         If chkdays.CheckState = CheckState.Checked Then
             ' Stores the checkbox as "1" or "0", not as a Boolean.
@@ -514,7 +675,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub txtdelai_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtdelai_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtdelai.LostFocus
 
         ' The raw text is saved as typed, without numeric validation. chkrows reads txtdelai.Text
         ' directly when it runs its query.
@@ -522,11 +683,11 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub txtdelai_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtdelai_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtdelai.TextChanged
 
     End Sub
 
-    Private Sub Button20_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button20_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button20.Click
 
         aide2.Show()
     End Sub

@@ -58,6 +58,11 @@ Partial Public Class Form1
     Dim mails As Long
     Dim urls As Long
     Dim resetlist As Boolean
+    Dim query2, SQLStringBG As String
+    ''' <summary>
+    ''' Counters read from table stats by comptage and shown by the labels; empty until then.
+    ''' </summary>
+    Dim adresses1 As String = "", adresses2 As String = "", adresses3 As String = "", adresses4 As String = ""
 
     ''' <summary>
     ''' The container is Private and stays Nothing unless a component is created with it. Components

@@ -1,0 +1,11 @@
+#!/usr/bin/env bash
+# Starts Magister: the services it needs (tools/services.sh: MariaDB with the schema, the local
+# SMTP server, the geocoding stand-in), then the program under Mono on the current display, or on
+# a new Xvfb display when there is none. Build first: dotnet build Magister.sln
+set -e
+top=$(cd "$(dirname "$0")" && pwd)
+bash "$top/tools/services.sh"
+export MONO_IOMAP=all
+cd "$top/src/bin/Debug/net48"
+if [ -n "$DISPLAY" ]; then exec mono Magister.exe "$@"; fi
+exec xvfb-run -a -s "-screen 0 1280x1024x24" mono Magister.exe "$@"

@@ -1,0 +1,20 @@
+''' <summary>
+''' Sorts ListView rows on the text of one column, ascending or descending as order says.
+''' </summary>
+Public Class ListViewItemComparer
+    Implements IComparer
+
+    Private col As Integer
+    Private order As SortOrder
+
+    Public Sub New(ByVal column As Integer, ByVal order As SortOrder)
+        col = column
+        Me.order = order
+    End Sub
+
+    Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
+        Dim resultat As Integer = String.Compare(CType(x, ListViewItem).SubItems(col).Text, CType(y, ListViewItem).SubItems(col).Text)
+        If order = SortOrder.Descending Then resultat = -resultat
+        Return resultat
+    End Function
+End Class
