@@ -407,11 +407,12 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Fits the results list to its tab, keeping its left and top margins.
+    ''' Fits the results list to the width of the tabs, keeping its margins, and to the height left
+    ''' above the row of buttons under it.
     ''' </summary>
     Private Sub tailleresults()
-        LVresults.Width = TabPage2.ClientSize.Width - 2 * LVresults.Left
-        LVresults.Height = TabPage2.ClientSize.Height - LVresults.Top - 8
+        LVresults.Width = TabControl1.DisplayRectangle.Width - 2 * LVresults.Left
+        LVresults.Height = Button10.Top - LVresults.Top - 6
     End Sub
 
     'Form remplace la méthode Dispose pour nettoyer la liste des composants.
