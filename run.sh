@@ -5,7 +5,7 @@
 set -e
 top=$(cd "$(dirname "$0")" && pwd)
 bash "$top/tools/services.sh"
-export MONO_IOMAP=all
+export MONO_IOMAP=all LANG=fr_FR.UTF-8
 cd "$top/src/bin/Debug/net48"
 if [ -n "$DISPLAY" ]; then exec mono Magister.exe "$@"; fi
 exec xvfb-run -a -s "-screen 0 1280x1024x24" mono Magister.exe "$@"

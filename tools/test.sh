@@ -9,7 +9,7 @@ dotnet build "$top/tests/Magister.Tests/Magister.Tests.vbproj" -nologo -v q
 bash "$top/tools/services.sh"
 runner=$(ls "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 out=$(mktemp -d)
-export HOME=$out MONO_IOMAP=all
+export HOME=$out MONO_IOMAP=all LANG=fr_FR.UTF-8
 cd "$top/tests/Magister.Tests/bin/Debug/net48"
 set +e
 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" Magister.Tests.dll -noshadow -parallel none -xml "$out/result.xml" "$@"
