@@ -219,7 +219,7 @@ Partial Public Class Form1
             ' saved in another folder keeps its full path and cannot be reloaded by name, because
             ' Cmbrubs_SelectedIndexChanged only looks in mesdocs.
             nomfic = Replace(dd.FileName, ".sel", "")
-            nomfic = Replace(nomfic, mesdocs & "\", "")
+            nomfic = Replace(nomfic, mesdocs & IO.Path.DirectorySeparatorChar, "")
             If Not (Cmbrubs.Items.Contains(nomfic)) Then
                 Cmbrubs.Items.Add(nomfic)
             End If
@@ -234,7 +234,7 @@ Partial Public Class Form1
             ' built the same way btnrub_Click builds them, so both lists match.
             If InStr(1, fic.ToString, ".sel") Then
                 nomfic = Replace(fic.ToString, ".sel", "")
-                nomfic = Replace(nomfic, mesdocs & "\", "")
+                nomfic = Replace(nomfic, mesdocs & IO.Path.DirectorySeparatorChar, "")
                 Cmbrubs.Items.Add(nomfic)
             End If
         Next
@@ -247,7 +247,7 @@ Partial Public Class Form1
             ' and name stripping as chargeselrub.
             If InStr(1, fic.ToString, ".sdp") Then
                 nomfic = Replace(fic.ToString, ".sdp", "")
-                nomfic = Replace(nomfic, mesdocs & "\", "")
+                nomfic = Replace(nomfic, mesdocs & IO.Path.DirectorySeparatorChar, "")
                 Cmbdepts.Items.Add(nomfic)
             End If
         Next

@@ -238,7 +238,7 @@ Partial Public Class Form1
             ' The list name comes from stripping .sdp and the folder prefix: mesdocs\Bretagne.sdp
             ' becomes Bretagne, while a file saved in another folder keeps its full path.
             line = Replace(file.FileName, ".sdp", "")
-            line = Replace(line, SessionState.mesdocs & "\", "")
+            line = Replace(line, SessionState.mesdocs & IO.Path.DirectorySeparatorChar, "")
             If Cmbdepts.Items.Contains(line) = False Then Cmbdepts.Items.Add(line)
         End If
     End Sub

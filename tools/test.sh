@@ -4,8 +4,8 @@
 # 'N passed, N failed' and fails when a test fails.
 set -e
 top=$(cd "$(dirname "$0")/.." && pwd)
-dotnet build "$top/stubs/Geocoder/Geocoder.vbproj" -nologo -v q
-dotnet build "$top/tests/Magister.Tests/Magister.Tests.vbproj" -nologo -v q
+dotnet build "$top/stubs/Geocoder/Geocoder.vbproj" -nologo -v q -clp:ErrorsOnly
+dotnet build "$top/tests/Magister.Tests/Magister.Tests.vbproj" -nologo -v q -clp:ErrorsOnly
 bash "$top/tools/services.sh"
 runner=$(ls "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 out=$(mktemp -d)

@@ -104,6 +104,20 @@ Public Module Ui
         c.GetType.GetMethod(methode, Prive, Nothing, {args.GetType}, Nothing).Invoke(c, {args})
     End Sub
 
+    ' Brings the control's tabs to the front, as a person does before using it.
+    Public Sub Montrer(ByVal c As Control)
+        Dim p As Control = c
+        Do Until p Is Nothing
+            If TypeOf p Is TabPage Then CType(p.Parent, TabControl).SelectedTab = CType(p, TabPage)
+            p = p.Parent
+        Loop
+    End Sub
+
+    Public Sub Cliquer(ByVal b As Button)
+        Montrer(b)
+        b.PerformClick()
+    End Sub
+
     Public Sub Touche(ByVal c As Control, ByVal cle As Keys)
         Lever(c, "OnKeyDown", New KeyEventArgs(cle))
         Lever(c, "OnKeyUp", New KeyEventArgs(cle))
