@@ -531,8 +531,6 @@ Partial Public Class Form1
         btnstop.Visible = True
         For Each ligne As ListViewItem In LVresults.CheckedItems
             n = n + 1
-            ' btnstop_Click clears envoi; Delay pumps the messages that let it run.
-            If envoi = False Then Exit For
             adresse = Trim(ligne.SubItems(7).Text)
             If InStr(adresse, "@") = 0 Then Continue For
             If licence = False And envoyes = 5 Then
@@ -545,6 +543,8 @@ Partial Public Class Form1
                 Continue For
             End If
             If envoyes + refuses > 0 Then Delay(Val(txtsec.Text))
+            ' btnstop_Click clears envoi while Delay pumps the messages.
+            If envoi = False Then Exit For
             txtencours.Text = n & " / " & total & " : " & adresse
             lesujet.Text = personnalise(txtsujet.Text, ligne)
             lemessage.Text = personnalise(messtxt.Text, ligne)

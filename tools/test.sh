@@ -12,7 +12,7 @@ out=$(mktemp -d)
 export HOME=$out MONO_IOMAP=all LANG=fr_FR.UTF-8
 cd "$top/tests/Magister.Tests/bin/Debug/net48"
 set +e
-xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" Magister.Tests.dll -noshadow -parallel none -xml "$out/result.xml" "$@"
+xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" Magister.Tests.exe -noshadow -parallel none -xml "$out/result.xml" "$@"
 code=$?
 set -e
 if [ ! -f "$out/result.xml" ]; then echo "0 passed, 1 failed"; exit 1; fi

@@ -24,6 +24,10 @@ Public Module Appli
         Dim f As Magister.Form1 = Nothing
         Ui.Run(Sub()
                    Magister.My.MyProject.Forms.Form1 = Nothing
+                   ' What a new process of the program would start with.
+                   Magister.SessionState.fichier = ""
+                   Magister.SessionState.numfaxs = ""
+                   Magister.DatabaseHelper.nofile = False
                    f = Magister.My.MyProject.Forms.Form1
                    f.Show()
                    Application.DoEvents()
