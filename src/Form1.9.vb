@@ -537,8 +537,14 @@ Partial Public Class Form1
                 MsgBox("Limité à 5 enregistrements")
                 Exit For
             End If
-            ' chkrows and insertrows work on the Access campaign file (campagnes.accdb).
-            If chkdays.Checked And chkrows(adresse) Then
+            ' chkrows and insertrows work on the Access campaign file (campagnes.accdb); where no
+            ' OLE DB provider can open it, the send goes on without it.
+            Dim deja As Boolean = False
+            Try
+                deja = chkdays.Checked AndAlso chkrows(adresse)
+            Catch ex As Exception
+            End Try
+            If deja Then
                 ignores = ignores + 1
                 Continue For
             End If
@@ -551,7 +557,10 @@ Partial Public Class Form1
             Select Case envoimail(adresse, lesujet.Text, lemessage.Text)
                 Case "True"
                     envoyes = envoyes + 1
-                    insertrows(txtsujet.Text, adresse)
+                    Try
+                        insertrows(txtsujet.Text, adresse)
+                    Catch ex As Exception
+                    End Try
                 Case "5.1."
                     delmail(adresse)
                     refuses = refuses + 1

@@ -7,7 +7,7 @@
 set -e
 top=$(cd "$(dirname "$0")/.." && pwd)
 state=${MAGISTER_STATE:-/tmp/magister}
-mkdir -p "$state/mail"
+mkdir -p "$state/mail/cur" "$state/mail/new" "$state/mail/tmp"
 
 port_open() { (exec 3<>/dev/tcp/127.0.0.1/$1) 2>/dev/null; }
 wait_port() { for _ in $(seq 1 60); do port_open "$1" && return 0; sleep 0.5; done; echo "port $1 did not open" >&2; return 1; }

@@ -9,6 +9,10 @@ dotnet build "$top/tests/Magister.Tests/Magister.Tests.vbproj" -nologo -v q -clp
 bash "$top/tools/services.sh"
 runner=$(ls "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 out=$(mktemp -d)
+# The runner gets the program's unhandled-exception policy (src/App.config) in its own config.
+cp -r "$(dirname "$runner")" "$out/runner"
+runner="$out/runner/xunit.console.exe"
+sed -i 's|<runtime>|<runtime><legacyUnhandledExceptionPolicy enabled="1" />|' "$runner.config"
 export HOME=$out MONO_IOMAP=all LANG=fr_FR.UTF-8
 cd "$top/tests/Magister.Tests/bin/Debug/net48"
 set +e

@@ -13,7 +13,7 @@ Public Module Courrier
     End Function
 
     ' The mails received since avant (a list taken with Fichiers), oldest first, as
-    ' "To|Subject|text of the first part".
+    ' "address|subject|text of the first part" (lines ended by vbLf).
     Public Function Nouveaux(ByVal avant As HashSet(Of String)) As List(Of String)
         Return Directory.GetFiles(Dossier()).Where(Function(p) Not avant.Contains(p)).OrderBy(Function(p) File.GetLastWriteTimeUtc(p)).ThenBy(Function(p) p).Select(AddressOf Lire).ToList()
     End Function
@@ -30,7 +30,9 @@ Public Module Courrier
             Case "base64" : corps = enc.GetString(Convert.FromBase64String(corps.Trim()))
             Case "quoted-printable" : corps = Qp(corps, enc)
         End Select
-        Return entete("To") & "|" & entete("Subject") & "|" & corps.Trim()
+        Dim a = entete("To")
+        If a.Contains("<") Then a = a.Substring(a.IndexOf("<") + 1).TrimEnd(">"c)
+        Return a & "|" & entete("Subject") & "|" & corps.Replace(vbCr, "").Trim()
     End Function
 
     Private Function Qp(ByVal texte As String, ByVal enc As Encoding) As String
