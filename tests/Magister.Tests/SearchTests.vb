@@ -79,6 +79,8 @@ Public Class SearchTests
                    Ui.Touche(f.txtcprech, Keys.Enter)
                    Assert.Equal("Dupont,Petit", Noms(f))
                    Assert.Equal(0, f.LVdept.CheckedItems.Count)
+                   Ui.Cliquer(f.Button24)
+                   Assert.Contains("75008;441;56000", Ui.Dernier())
                End Sub)
     End Sub
 
