@@ -84,6 +84,12 @@ Public Class SessionTests
         ' Closing the window also keeps the checked categories and departments.
         Assert.Equal(rubrique, lire("rubs.txt"))
         Assert.Equal(dept, lire("depts.txt"))
+        ' The next start reads them back.
+        Dim f = Appli.Ouvrir()
+        Ui.Run(Sub()
+                   Assert.Equal("smtp.exemple.fr|moi@exemple.fr|2525", f.txtserv.Text & "|" & f.txtexp.Text & "|" & f.txtport.Text)
+                   Assert.Equal("smtp.fax.fr|fax@exemple.fr|JETON|587", f.smtp.Text & "|" & f.txtmailpopfax.Text & "|" & f.txttoken.Text & "|" & f.txtportfax.Text)
+               End Sub)
     End Sub
 
     <Fact>
