@@ -33,6 +33,9 @@ Partial Public Class Form1
         ' read only in the branch that appends it.
         If Radiotout.Checked = False Then
           clausewhere()
+          If Mid(clause, 1, 4) = " AND" Or Mid(clause, 2, 4) = " AND" Or Mid(clause, 3, 4) = " AND" Then
+            clause = Replace(clause, " AND", " WHERE", 1, 1)
+          End If
         End If
         If Radiotout.Checked = False Then
           query = "SELECT d.id, d.nom, d.adresse, d.cp, d.ville, d.tel, d.fax, d.mobile, d.mail, d.url, d.cat FROM data d " & clause
@@ -331,9 +334,7 @@ Partial Public Class Form1
     numtel(txtrechfax.Text)
     If txtrechfax.TextLength = 10 Then
       ConnectDatabase()
-      ' The shared clause field is appended after the fax condition, so this search also carries
-      ' whatever filter clause holds at that moment.
-      query = "SELECT id, nom, adresse, cp, ville, tel, fax, mobile, mail, url, cat FROM data WHERE data.fax LIKE @fax " & clause
+      query = "SELECT id, nom, adresse, cp, ville, tel, fax, mobile, mail, url, cat FROM data WHERE data.fax LIKE @fax "
       Application.DoEvents()
       Dim mySelectQuery As New MySqlCommand(query, conn)
       mySelectQuery.Parameters.AddWithValue("@fax", "%" & txtrechfax.Text & "%")

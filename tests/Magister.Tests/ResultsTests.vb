@@ -60,6 +60,17 @@ Public Class ResultsTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Nouvelle_recherche_apres_un_tri()
+        Dim f = Resultats()
+        Ui.Run(Sub()
+                   Ui.Lever(f.LVresults, "OnColumnClick", New ColumnClickEventArgs(3))
+                   Ui.Cliquer(f.Button6)
+                   Assert.Equal("Dupont Plomberie:Paris:Plombiers,Durand Bois:Paris:Menuisiers,Martin Pain:Lyon:Boulangeries,Petit Plomb:Marseille:Plombiers",
+                                String.Join(",", f.LVresults.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & ":" & i.SubItems(3).Text & ":" & i.SubItems(9).Text).OrderBy(Function(s) s)))
+               End Sub)
+    End Sub
+
     ' Alpha 1 rue A 75001 (tel 1, fax 9, mail, site), Alpha 1 rue A 75002 (tel 2, fax 9),
     ' Alpha 2 rue B 75001 (tel 1, mail), Beta 3 rue C 75003 (tel 4, site).
     <Theory>

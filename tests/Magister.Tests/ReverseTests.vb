@@ -34,6 +34,20 @@ Public Class ReverseTests
     End Sub
 
     <Fact>
+    Public Sub Fax_apres_une_recherche()
+        Dim f = Ouvrir(True)
+        Ui.Run(Sub()
+                   Cocher(f.CategoryList, "Menuisiers")
+                   Cocher(f.LVdept, "75")
+                   Ui.Cliquer(f.Button6)
+                   Ui.Montrer(f.txtrechfax)
+                   f.txtrechfax.Text = "01.45.00.00.02"
+                   Ui.Touche(f.txtrechfax, Keys.Enter)
+                   Assert.Equal("Dupont Plomberie", Trouves(f))
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Messages_licence_longueur_et_introuvable()
         Dim f = Ouvrir(False)
         Ui.Run(Sub()

@@ -136,6 +136,14 @@ Public Class SearchTests
     End Sub
 
     <Fact>
+    Public Sub Recherche_par_date_avec_un_departement_sans_rubrique()
+        Assert.Equal("Durand", Chercher(Sub(f)
+                                            Cocher(f.LVdept, "75")
+                                            f.txtdate.Text = "01/02/2026"
+                                        End Sub))
+    End Sub
+
+    <Fact>
     Public Sub Mot_cle_coche_les_rubriques()
         Appli.Neuf()
         Annuaire()
