@@ -64,10 +64,13 @@ Public Class ResultsTests
     Public Sub Nouvelle_recherche_apres_un_tri()
         Dim f = Resultats()
         Ui.Run(Sub()
-                   Ui.Lever(f.LVresults, "OnColumnClick", New ColumnClickEventArgs(3))
-                   Ui.Cliquer(f.Button6)
-                   Assert.Equal("Dupont Plomberie:Paris:Plombiers,Durand Bois:Paris:Menuisiers,Martin Pain:Lyon:Boulangeries,Petit Plomb:Marseille:Plombiers",
-                                String.Join(",", f.LVresults.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & ":" & i.SubItems(3).Text & ":" & i.SubItems(9).Text).OrderBy(Function(s) s)))
+                   ' By city, then by name (a new row holds its name before its cells).
+                   For Each colonne In {3, 0}
+                       Ui.Lever(f.LVresults, "OnColumnClick", New ColumnClickEventArgs(colonne))
+                       Ui.Cliquer(f.Button6)
+                       Assert.Equal("Dupont Plomberie:Paris:Plombiers,Durand Bois:Paris:Menuisiers,Martin Pain:Lyon:Boulangeries,Petit Plomb:Marseille:Plombiers",
+                                    String.Join(",", f.LVresults.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & ":" & If(i.SubItems.Count > 9, i.SubItems(3).Text & ":" & i.SubItems(9).Text, "")).OrderBy(Function(s) s)))
+                   Next
                End Sub)
     End Sub
 
