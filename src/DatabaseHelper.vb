@@ -130,6 +130,9 @@ Module DatabaseHelper
             If Form1.LVdept.Items.Count > 0 Then
                 Form1.LVdept.Items.Clear()
             End If
+            If Form1.LVREG.Items.Count > 0 Then
+                Form1.LVREG.Items.Clear()
+            End If
             ConnectDatabase()
             SessionState.query = ""
             ' The regexp is unanchored, so any label containing C followed by a digit is excluded,
@@ -172,9 +175,9 @@ Module DatabaseHelper
             Form1.LVREG.Items.Add("Provence-Alpes-Côte d'Azur")
             Form1.LVREG.Items.Add("Outre Mer")
             Form1.LVREG.Items.Add("Monaco")
-            ' Reached only on success; the Catch path does not call it.
             SessionState.fini()
         Catch ex As Exception
+            SessionState.fini()
             ' Closed before reporting because error_rapport opens the same shared connection
             ' itself.
             DisconnectDatabase()
@@ -297,19 +300,19 @@ Module DatabaseHelper
         End If
     End Sub
     ''' <summary>
-    ''' Deletes matching rows from telsmails and blanks, rather than deletes, the mail field in
-    ''' data, both in one command.
+    ''' Deletes the rows of telsmails holding this address and blanks, rather than deletes, the
+    ''' mail field in data where it is this address, both in one command.
     ''' </summary>
     Public Sub delmail(ByVal email As String)
         Try
             ConnectDatabase()
-            Dim requet As String = "DELETE FROM telsmails WHERE email LIKE @email; UPDATE data set mail = '' WHERE mail LIKE @email;"
+            Dim requet As String = "DELETE FROM telsmails WHERE email = @email; UPDATE data set mail = '' WHERE mail = @email;"
             Dim cmd = New MySqlCommand With {
                            .Connection = conn,
                             .CommandType = CommandType.Text,
                             .CommandText = requet
                         }
-            cmd.Parameters.AddWithValue("@email", "%" & email & "%")
+            cmd.Parameters.AddWithValue("@email", email)
             cmd.ExecuteNonQuery()
         Catch ex As Exception
             error_rapport(Reflection.MethodBase.GetCurrentMethod.Name, Err.Number & " : " & ex.Message)

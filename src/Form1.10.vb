@@ -57,9 +57,9 @@ Partial Public Class Form1
                             For countsoustitem = 0 To UBound(blok2) - 1
                                 LVresults.Items(countitem).SubItems.Add(blok2(countsoustitem + 1).ToString)
                             Next
-                            ' This loop runs UBound(blok2) times, whatever the column count, so it
-                            ' appends that many blank subitems after the filled ones.
-                            For countsoustitem = LVresults.Columns.Count - UBound(blok2) To LVresults.Columns.Count - 1
+                            ' Blank subitems follow the filled ones up to the column count, so a
+                            ' short line still has a cell in every column.
+                            For countsoustitem = UBound(blok2) + 1 To LVresults.Columns.Count - 1
                                 LVresults.Items(countitem).SubItems.Add("")
                             Next
                             countitem = countitem + 1
@@ -299,7 +299,7 @@ Partial Public Class Form1
                 Kill(mesdocs & "\" & Cmbrubs.Text & ".sel")
             End If
             If Cmbrubs.Text.Length > 0 Then
-                Cmbrubs.Items.RemoveAt(Cmbrubs.Items.IndexOf(Cmbrubs.Text))
+                Cmbrubs.Items.Remove(Cmbrubs.Text)
                 Cmbrubs.Text = ""
             End If
         End If
@@ -437,6 +437,7 @@ Partial Public Class Form1
     Private Sub btncocher_Click(sender As Object, e As EventArgs) Handles btncocher.Click
         Dim col As Integer
         Dim t As Integer
+        If cmbentete.SelectedIndex < 0 Then MsgBox("Choisissez une colonne") : Exit Sub
         attente()
         For col = 0 To LVresults.Items.Count - 1
             ' The match is a case-insensitive substring test. With an empty txtcontenant, InStr
@@ -452,6 +453,7 @@ Partial Public Class Form1
     Private Sub btndecocher_Click(sender As Object, e As EventArgs) Handles btndecocher.Click
         Dim col As Integer
         Dim t As Integer
+        If cmbentete.SelectedIndex < 0 Then MsgBox("Choisissez une colonne") : Exit Sub
         attente()
         For col = 0 To LVresults.Items.Count - 1
             If InStr(LVresults.Items(col).SubItems(cmbentete.SelectedIndex).Text, txtcontenant.Text, vbTextCompare) Then
@@ -521,10 +523,10 @@ Partial Public Class Form1
                 adrurl = LVresults.Items(c).SubItems(8).Text
                 Debug.Print(adrurl)
                 Dim dom() As String = Strings.Split(adrurl, ".")
-                If UBound(dom) = 1 And InStr(adrurl, "www") = 0 Then
+                If UBound(dom) = 1 And InStr(adrurl, "www") = 0 And InStr(adrurl, "://") = 0 Then
                     adrurl = "www." & Trim(LVresults.Items(c).SubItems(8).Text)
                 End If
-                If InStr(adrurl, "http://") = 0 Then
+                If InStr(adrurl, "http://") = 0 And InStr(adrurl, "https://") = 0 Then
                     adrurl = "http://" & adrurl
                 End If
                 domain = getdomain(adrurl)

@@ -115,11 +115,12 @@ Partial Public Class Form1
     End Function
 
     ''' <summary>
-    ''' Uses the ListBox's own lookup as the duplicate test. Setting Text selects a matching item if
-    ''' one exists, so SelectedIndex stays -1 only for a new string, which is then appended. A
-    ''' matching item is left selected.
+    ''' Uses the ListBox's own lookup as the duplicate test. The selection is cleared, then setting
+    ''' Text selects a matching item if one exists, so SelectedIndex stays -1 only for a new string,
+    ''' which is then appended. A matching item is left selected.
     ''' </summary>
     Private Sub addunique(ByVal stringtoadd As String, ByVal lst As ListBox)
+        lst.SelectedIndex = -1
         lst.Text = stringtoadd
         If lst.SelectedIndex = -1 Then lst.Items.Add(stringtoadd)
     End Sub
@@ -193,12 +194,11 @@ Partial Public Class Form1
     
     Private Sub Btnpoubdept_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btnpoubdept.Click
         ' Deletes the .sdp file for the current entry, removes the entry from the combo box and
-        ' clears all checks. RemoveAt uses IndexOf on the typed text, so that text must match an
-        ' existing item.
+        ' clears all checks. A typed text that matches no item removes nothing from the list.
         If Cmbdepts.Items.Count > 0 Then
             If IO.File.Exists(SessionState.mesdocs & "\" & Cmbdepts.Text & ".sdp") Then Kill(SessionState.mesdocs & "\" & Cmbdepts.Text & ".sdp")
             If Cmbdepts.Text.Length > 0 Then
-                Cmbdepts.Items.RemoveAt(Cmbdepts.Items.IndexOf(Cmbdepts.Text))
+                Cmbdepts.Items.Remove(Cmbdepts.Text)
                 Cmbdepts.Text = ""
             End If
         End If

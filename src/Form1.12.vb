@@ -33,7 +33,7 @@ Public Class Mail
         Try
             'send mail!
 
-            Dim sc As New SmtpClient(Form1.smtp.Text, Convert.ToInt32(Form1.txtportfax.Text))
+            Using sc As New SmtpClient(Form1.smtp.Text, Convert.ToInt32(Form1.txtportfax.Text))
             SessionState.attente()
             If InStr(Form1.smtp.Text, "gmail.com") > 0 Then
                 sc.EnableSsl = True
@@ -45,14 +45,18 @@ Public Class Mail
                 DatabaseHelper.letype = ""
             End If
             SessionState.numfaxs = ""
-            Form1.TabControl1.TabIndex = 0
+            Form1.TabControl1.SelectedIndex = 0
             Call SessionState.fini()
             Return True
+            End Using
         Catch ex As Exception
             Dim trace As StackTrace = New StackTrace(True)
             trace = New StackTrace(ex, True)
             DatabaseHelper.error_rapport(MethodBase.GetCurrentMethod.Name, Err.Number & " ligne: " & Erl() & " stackline: " & trace.GetFrame(0).GetFileLineNumber.ToString & " : " & ex.Message)
             Return False
+        Finally
+            ' Releases the attached file, sent or not.
+            _Mail.Dispose()
         End Try
     End Function
 
@@ -60,7 +64,7 @@ Public Class Mail
         Try
             'send mail!
 
-            Dim sc As New SmtpClient(Form1.txtserv.Text, Convert.ToInt32(Form1.txtport.Text))
+            Using sc As New SmtpClient(Form1.txtserv.Text, Convert.ToInt32(Form1.txtport.Text))
             SessionState.attente()
             If InStr(Form1.txtserv.Text, "gmail.com") > 0 Then
                 sc.EnableSsl = True
@@ -73,6 +77,7 @@ Public Class Mail
             Form1.TabControl1.TabIndex = 0
             Call SessionState.fini()
             Return "True"
+            End Using
         Catch ex As Exception
             If (InStr(ex.Message, "5.4.5") <> 0) Then
                 Return "5.4.5"
@@ -90,7 +95,8 @@ Public Class Mail
                 DatabaseHelper.error_rapport(MethodBase.GetCurrentMethod.Name, Err.Number & " ligne: " & Erl() & " stackline: " & trace.GetFrame(0).GetFileLineNumber.ToString & " : " & ex.Message)
                 Return "False"
             End If
-
+        Finally
+            _Mail.Dispose()
         End Try
     End Function
 
@@ -118,7 +124,7 @@ Public Class Mails
         Try
             'send mail!
 
-            Dim sc As New SmtpClient(Form1.txtserv.Text, Convert.ToInt32(Form1.txtport.Text))
+            Using sc As New SmtpClient(Form1.txtserv.Text, Convert.ToInt32(Form1.txtport.Text))
             SessionState.attente()
             If InStr(Form1.txtserv.Text, "gmail.com") > 0 Then
                 sc.EnableSsl = True
@@ -131,6 +137,7 @@ Public Class Mails
             Form1.TabControl1.TabIndex = 0
             Call SessionState.fini()
             Return "True"
+            End Using
         Catch ex As Exception
             If (InStr(ex.Message, "5.4.5") <> 0) Then
                 Return "5.4.5"

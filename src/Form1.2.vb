@@ -139,7 +139,7 @@ Partial Public Class Form1
         Dim pas As Integer
         Dim lescps() As String
         ' Text without ";" gives a single element. A trailing ";", as in "75;", gives an empty
-        ' last element whose pattern '%' matches every postal code.
+        ' last element, which the loops below skip.
         lescps = Split(txtcprech.Text, ";")
         Application.DoEvents()
         If CategoryList.CheckedItems.Count > 0 Then
@@ -161,6 +161,7 @@ Partial Public Class Form1
                 ' this loop and single codes take the branch below.
                 If UBound(lescps) > 0 Then
                     For i As Integer = 0 To UBound(lescps)
+                        If lescps(i) = "" Then Continue For
                         If InStr(clause, "d.CP LIKE") > 0 Then
                             clause += " OR d.CP LIKE '" & MySqlHelper.EscapeString(lescps(i).ToString) & "%'"
                         Else
@@ -184,6 +185,7 @@ Partial Public Class Form1
             If InStr(txtcprech.Text, ";") > 0 Then
                 If UBound(lescps) > 0 Then
                     For i As Integer = 0 To UBound(lescps)
+                        If lescps(i) = "" Then Continue For
                         If InStr(clause, "d.CP LIKE") > 0 Then
                             clause += " OR d.CP LIKE '" & MySqlHelper.EscapeString(lescps(i).ToString) & "%'"
                         Else
@@ -269,6 +271,7 @@ Partial Public Class Form1
         ' Disabled during the fill because the fill methods call DoEvents, which would otherwise
         ' let a second click start a nested search over the same clause and list.
         Button6.Enabled = False
+        Try
         If txtcprech.TextLength > 1 Then
             remplit_resultcp()
             ' After a postal code search every department is unchecked, so a later search without
@@ -284,6 +287,10 @@ Partial Public Class Form1
                 remplit_result()
             End If
         End If
+        Catch ex As Exception
+            ' The search has logged the failure and closed the connection; the button comes back.
+            MsgBox(ex.Message)
+        End Try
         Button6.Enabled = True
         CountLabel.Visible = True
         fini()
@@ -320,6 +327,7 @@ Partial Public Class Form1
                 If Mid(clause, 1, 4) = " AND" Or Mid(clause, 2, 4) = " AND" Or Mid(clause, 3, 4) = " AND" Then
                     clause = Replace(clause, " AND", " WHERE", 1, 1)
                 End If
+                Try
                 ConnectDatabase()
                 If chkdataf.Checked = True Then
 
@@ -402,8 +410,8 @@ Partial Public Class Form1
                         ' Updates the counters and the tab-separated busine line. Field 3 (postal
                         ' code), 5 (phone) and 6 (fax) count when non-empty, 8 (mail) when it has
                         ' "@" and 9 (website) when it has ".". The upper bound is FieldCount minus
-                        ' 4: 16 with the 20-field join, 7 with 11 fields.
-                        For i As Integer = 2 To reader.FieldCount - 4 'les adresses
+                        ' 2: 18 with the 20-field join, 9 with 11 fields.
+                        For i As Integer = 2 To reader.FieldCount - 2 'les adresses
                             If i = 3 Then
                                 If reader.Item(i).ToString.Length > 0 Then
                                     adresses += 1
@@ -473,6 +481,13 @@ Partial Public Class Form1
                     DisconnectDatabase()
                     MsgBox("Pas de résultat")
                 End If
+                Catch ex As Exception
+                    ' A failed query or read closes the connection, and with it the reader, and
+                    ' is logged before Button6_Click reports it.
+                    DisconnectDatabase()
+                    error_rapport(System.Reflection.MethodBase.GetCurrentMethod().Name, ex.Message & " : " & query)
+                    Throw
+                End Try
             Else
                 MsgBox("Pas de département coché")
             End If
@@ -591,7 +606,7 @@ Partial Public Class Form1
 
 
                         busine = busine + vbTab ' le titre
-                        For i As Integer = 2 To reader.FieldCount - 4 'les adresses
+                        For i As Integer = 2 To reader.FieldCount - 2 'les adresses
                             If i = 3 Then
                                 If reader.Item(i).ToString.Length > 0 Then
                                     adresses += 1

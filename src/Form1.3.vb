@@ -124,9 +124,9 @@ Partial Public Class Form1
             End If
 
             nom = nom & vbTab
-            ' FieldCount minus 4 sets the last field visited; with the eleven selected columns
-            ' FieldCount is 11, so ii runs from 2 to 7.
-            For ii = 2 To reader.FieldCount - 4
+            ' FieldCount minus 2 sets the last field visited; with the eleven selected columns
+            ' FieldCount is 11, so ii runs from 2 to 9.
+            For ii = 2 To reader.FieldCount - 2
               Select Case ii
                 Case 3
                   ' Field 3 counts toward adresses whenever it is non-empty, and fields 5 and 6
@@ -231,10 +231,10 @@ Partial Public Class Form1
     attente()
 
     LVrech.Items.Clear()
-    ' The length check below reads txtrechtel.TextLength directly, so the text must be exactly 10
-    ' characters as typed.
-    numtel(txtrechtel.Text)
+    ' The number is cleaned first, so the length check below reads its 10 digits.
+    txtrechtel.Text = numtel(txtrechtel.Text)
     If txtrechtel.TextLength = 10 Then
+      Try
       ConnectDatabase()
       ' LIKE with % on both sides matches the number anywhere in the tel column, so a search can
       ' return several listings; a % or _ typed by the user also acts as a wildcard.
@@ -266,7 +266,7 @@ Partial Public Class Form1
           LVrech.Items.Item(p).SubItems.Add(reader2.Item(9).ToString)
           LVrech.Items.Item(p).SubItems.Add(reader2.Item(10).ToString)
           nom = nom & vbTab
-          For i = 2 To reader2.FieldCount - 4
+          For i = 2 To reader2.FieldCount - 2
             Select Case i
               Case 3
                 If reader2.Item(i).ToString.Length > 0 Then adresses = adresses + 1
@@ -300,10 +300,15 @@ Partial Public Class Form1
       Else
         MsgBox("Téléphone non trouvé!")
       End If
-      ' The reader is closed and the connection released whether or not a row matched; this method
-      ' has no Try, so an exception skips these calls.
+      ' The reader is closed and the connection released whether or not a row matched; on an
+      ' exception the Catch closes the connection, and with it the reader.
       reader2.Close()
       DisconnectDatabase()
+      Catch ex As Exception
+        DisconnectDatabase()
+        error_rapport(System.Reflection.MethodBase.GetCurrentMethod.Name, ex.Message)
+        MsgBox(ex.Message)
+      End Try
       fini()
     Else
       fini()
@@ -330,9 +335,10 @@ Partial Public Class Form1
     attente()
 
     LVrech.Items.Clear()
-    ' As in the phone search, the length check below uses the text as typed.
-    numtel(txtrechfax.Text)
+    ' As in the phone search, the length check below reads the cleaned number.
+    txtrechfax.Text = numtel(txtrechfax.Text)
     If txtrechfax.TextLength = 10 Then
+      Try
       ConnectDatabase()
       query = "SELECT id, nom, adresse, cp, ville, tel, fax, mobile, mail, url, cat FROM data WHERE data.fax LIKE @fax "
       Application.DoEvents()
@@ -358,7 +364,7 @@ Partial Public Class Form1
         LVrech.Items.Item(p).SubItems.Add(reader2.Item(9).ToString)
         LVrech.Items.Item(p).SubItems.Add(reader2.Item(10).ToString)
         nom = nom & vbTab
-        For i = 2 To reader2.FieldCount - 4
+        For i = 2 To reader2.FieldCount - 2
           Select Case i
             Case 3
               If reader2.Item(i).ToString.Length > 0 Then adresses = adresses + 1
@@ -391,6 +397,11 @@ Partial Public Class Form1
       Loop
       reader2.Close()
       DisconnectDatabase()
+      Catch ex As Exception
+        DisconnectDatabase()
+        error_rapport(System.Reflection.MethodBase.GetCurrentMethod.Name, ex.Message)
+        MsgBox(ex.Message)
+      End Try
       fini()
     Else
       fini()
@@ -421,6 +432,7 @@ Partial Public Class Form1
     ' At least three characters are required, so short fragments do not match most of the table
     ' through the surrounding % wildcards.
     If txtrechmail.TextLength > 2 Then
+      Try
       ConnectDatabase()
       query = "SELECT id, nom, adresse, cp, ville, tel, fax, mobile, mail, url, cat FROM data WHERE data.mail LIKE @mail"
       Application.DoEvents()
@@ -446,7 +458,7 @@ Partial Public Class Form1
         LVrech.Items.Item(p).SubItems.Add(reader.Item(9).ToString)
         LVrech.Items.Item(p).SubItems.Add(reader.Item(10).ToString)
         nom = nom & vbTab
-        For i = 2 To reader.FieldCount - 4
+        For i = 2 To reader.FieldCount - 2
           Select Case i
             Case 3
               If reader.Item(i).ToString.Length > 0 Then adresses = adresses + 1
@@ -479,6 +491,11 @@ Partial Public Class Form1
       Loop
       reader.Close()
       DisconnectDatabase()
+      Catch ex As Exception
+        DisconnectDatabase()
+        error_rapport(System.Reflection.MethodBase.GetCurrentMethod.Name, ex.Message)
+        MsgBox(ex.Message)
+      End Try
       fini()
     Else
       fini()

@@ -56,6 +56,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub addunique(ByVal stringtoadd As String, ByVal lst As CheckedListBox)
         ' Side effect: when a match exists it stays selected after the call.
+        lst.SelectedIndex = -1
         lst.Text = stringtoadd
         If lst.SelectedIndex = -1 Then
             lst.Items.Add(stringtoadd)
@@ -658,7 +659,7 @@ Partial Public Class Form1
                 ' The message names the file as the mailing source, matching fichier set above.
                 txtdate.Text = ""
                 MsgBox("Fichier sauvé : " & dialogue.FileName & ". Ce fichier est la source par défaut du publipostage")
-                TabControl1.TabIndex = 0
+                TabControl1.SelectedIndex = 0
             Else
                 MsgBox("Fichier non sauvé!" & dialogue.FileName & ". Cliquez à nouveau pour sauver un fichier Acrobat PDF")
             End If
@@ -790,7 +791,7 @@ Partial Public Class Form1
                 ' In this export the statistics call comes after the confirmation message, once
                 ' the connection has been closed.
                 stats("texte")
-                TabControl1.TabIndex = 0
+                TabControl1.SelectedIndex = 0
             Else
                 MsgBox("Fichier non sauvé!" & dialogue.FileName & ". Cliquez à nouveau pour sauver un fichier Acrobat PDF")
             End If

@@ -144,6 +144,8 @@ Partial Public Class Form1
             reader.Close() : reader = Nothing : cmd = Nothing
             DisconnectDatabase()
         Catch ex As Exception
+            ' Closing the connection closes the reader too, before error_rapport reopens it.
+            DisconnectDatabase()
             ' The report joins the method name, Err.Number, Erl and the line of the frame that
             ' threw; that line number is 0 unless debug symbols ship with the program.
             Dim stackTrace As New StackTrace(True)
@@ -245,15 +247,16 @@ Partial Public Class Form1
         ElseIf SessionState.fichier.Length = 0 Then
             MsgBox("Choisissez un fichier source")
         Else
+            Dim wordApp As Word.Application = Nothing
+            Dim doc As Word.Document = Nothing
+            Dim mise As Word.AutoTextEntry = Nothing
             Try
                 Cursor.Current = Cursors.WaitCursor
                 Dim modele() As String
                 Dim etiquette As String = ""
                 Dim extension As String
-                Dim wordApp As Word.Application
-                Dim doc As Word.Document
                 Dim nomTable As String = ""
-                extension = Path.GetExtension(SessionState.fichier)
+                extension = LCase(Path.GetExtension(SessionState.fichier))
                 ' List entries hold tab-separated fields; only the text before the first tab is
                 ' passed to Word as the label name.
                 modele = Split(listavery.SelectedItem.ToString(), vbTab)
@@ -262,7 +265,6 @@ Partial Public Class Form1
                 doc = wordApp.Documents.Add()
                 doc.PageSetup.PaperSize = Word.WdPaperSize.wdPaperA4
                 With doc.MailMerge
-                    Dim mise As Word.AutoTextEntry
                     With .Fields
                         .Add(wordApp.Selection.Range, "Nom")
                         wordApp.Selection.TypeParagraph()
@@ -278,16 +280,19 @@ Partial Public Class Form1
                     mise = wordApp.NormalTemplate.AutoTextEntries.Add("MyLabelLayout", doc.Content)
                     doc.Content.Delete()
                     .MainDocumentType = Word.WdMailMergeMainDocType.wdMailingLabels
+                    ' Without a licence, or with a source it cannot open, the merge stops here: it
+                    ' would fail without a data source.
                     If licence = False Then
                         MsgBox("Activez la licence")
+                        Exit Try
                     Else
-                        ' Path.GetExtension keeps letter case, so a file ending in .CSV or .XLS
-                        ' reaches Case Else.
+                        ' The extension is compared in lower case, so .CSV is read as .csv.
                         Select Case extension
                             Case ".csv"
                                 .OpenDataSource(SessionState.fichier)
                             Case ".txt"
                                 MsgBox("format en cours de construction (txt)")
+                                Exit Try
                             Case ".xls"
                                 ' The Excel ODBC driver names a worksheet table after the sheet
                                 ' with a trailing $, so the default gives SELECT * FROM [Feuil1$].
@@ -306,6 +311,7 @@ Partial Public Class Form1
                                 .OpenDataSource(Name:=SessionState.fichier, LinkToSource:=True, AddToRecentFiles:=False, Connection:="TABLE " & nomTable)
                             Case Else
                                 MsgBox("format non reconnu...pour l'instant!")
+                                Exit Try
                         End Select
                     End If
                     wordApp.MailingLabel.CreateNewDocument(etiquette, "", "MyLabelLayout")
@@ -339,6 +345,14 @@ Partial Public Class Form1
             Finally
                 ' The cursor is restored on every path, including after an error.
                 Cursor.Current = Cursors.Default
+                ' A merge that stopped before Word was shown leaves no hidden Word behind: the
+                ' layout entry goes, the scratch document closes and Word quits.
+                If wordApp IsNot Nothing AndAlso Not wordApp.Visible Then
+                    If mise IsNot Nothing Then mise.Delete()
+                    If doc IsNot Nothing Then doc.Close(False)
+                    wordApp.NormalTemplate.Saved = True
+                    wordApp.Quit(False)
+                End If
             End Try
         End If
     End Sub

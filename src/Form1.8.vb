@@ -124,15 +124,14 @@ Partial Public Class Form1
                 saveFileDialog2.Filter = "Excel|*.xlsx;*.xls"
             End If
 
-            ' If the dialog is cancelled, SessionState.fichier keeps its previous value and SaveAs
-            ' still runs with it. The saved path is what the mail merge handler reads as its
-            ' source.
+            ' Only a chosen file is saved, as an .xls or .xlsx workbook after its extension; a
+            ' cancelled dialog saves nothing. The saved path is what the mail merge handler reads
+            ' as its source.
             If saveFileDialog2.ShowDialog() = DialogResult.OK Then
                 SessionState.fichier = saveFileDialog2.FileName
 
+            xlWkBk.SaveAs(SessionState.fichier, If(LCase(Path.GetExtension(SessionState.fichier)) = ".xls", Excel.XlFileFormat.xlExcel8, Excel.XlFileFormat.xlOpenXMLWorkbook))
             End If
-
-            xlWkBk.SaveAs(SessionState.fichier)
 
             ' References are released from the innermost object outwards, sheet, workbook,
             ' collection, then application, with Quit in between, so no COM reference to the
@@ -144,7 +143,7 @@ Partial Public Class Form1
             xlApp.Quit()
             releaseObject(xlApp)
 
-            MsgBox("Fichier sauvé : " & saveFileDialog2.FileName & ". Ce fichier est la source par défaut du publipostage")
+            If saveFileDialog2.FileName.Length > 0 Then MsgBox("Fichier sauvé : " & saveFileDialog2.FileName & ". Ce fichier est la source par défaut du publipostage") Else MsgBox("Opération abandonnée.")
 
 
         Catch ex As Exception
@@ -221,7 +220,7 @@ Partial Public Class Form1
         End If
         Try
             Dim table As String = ""
-            Dim ext = Path.GetExtension(SessionState.fichier)
+            Dim ext = LCase(Path.GetExtension(SessionState.fichier))
 
 
             ' Late-bound creation; if Word is absent, the exception message contains "Cannot
@@ -250,13 +249,13 @@ Partial Public Class Form1
 
             With wrdMailMerge
 
-                ' Without a licence no data source is attached, yet the template building and
-                ' Execute below still run.
+                ' Without a licence no data source is attached: a merge would fail, so Word quits.
                 If DatabaseHelper.licence = False Then
                     MsgBox("Activez la licence")
+                    wrdApp.Quit(False) : Exit Sub
                 Else
 
-                    ' .txt and unknown extensions only show a message and attach no source.
+                    ' .txt and unknown extensions only show a message, attach no source and quit Word.
                     Select Case ext
 
                         Case ".csv"
@@ -264,6 +263,7 @@ Partial Public Class Form1
 
                         Case ".txt"
                             MsgBox("format en cours de construction (txt)")
+                            wrdApp.Quit(False) : Exit Sub
 
                         Case ".xls"
                             ' The reply becomes the ODBC sheet reference; for example, Clients
@@ -292,6 +292,7 @@ Partial Public Class Form1
                         Case Else
 
                             MsgBox("format non reconnu...pour l'instant!")
+                            wrdApp.Quit(False) : Exit Sub
                     End Select
 
                 End If

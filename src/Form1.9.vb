@@ -27,7 +27,7 @@ Partial Public Class Form1
         Try
 
             Dim table As String = ""
-            Dim ext As String = System.IO.Path.GetExtension(SessionState.fichier)
+            Dim ext As String = LCase(System.IO.Path.GetExtension(SessionState.fichier))
 
             ' The late-bound CreateObject fails with a "Cannot create ActiveX" error when Word
             ' cannot be started; the Catch below turns that message into a hint.
@@ -50,11 +50,12 @@ Partial Public Class Form1
 
             With objMailMerge
 
-                ' Without a licence only a message is shown, and no data source is attached to the
-                ' merge.
+                ' Without a licence, or with a source it cannot open, only a message is shown and
+                ' Word quits: a merge without a data source would fail.
                 If DatabaseHelper.licence = False Then
 
                     MsgBox("Activez la licence")
+                    wrdApp.Quit(False) : Exit Sub
 
                 Else
 
@@ -67,6 +68,7 @@ Partial Public Class Form1
 
                         Case ".txt"
                             MsgBox("format en cours de construction (txt)")
+                            wrdApp.Quit(False) : Exit Sub
 
                         Case ".xls"
                             ' The sheet name gets "$" appended inside brackets in the query, so
@@ -98,6 +100,7 @@ Partial Public Class Form1
 
                         Case Else
                             MsgBox("format non reconnu...pour l'instant!")
+                            wrdApp.Quit(False) : Exit Sub
 
                     End Select
 
@@ -307,6 +310,7 @@ Partial Public Class Form1
                     Return True
 
                 End If
+                error_rapport(System.Reflection.MethodBase.GetCurrentMethod.Name, ex.Message)
 
             Finally
 
@@ -354,11 +358,12 @@ Partial Public Class Form1
             Dim z As Integer, nomfich As String = ""
             Dim MyTable As New DataTable("liste")   'crée nouvelle data table
 
-            ' NOM is unique and non-null, so Rows.Add throws a ConstraintException on a repeated
-            ' name. The empty Catch absorbs it, and DG1 is then left unbound.
+            ' NOM is unique and non-null, and the table's key, so a checked row whose name is
+            ' already in the table is left out rather than added twice.
             Dim dtCatCol As DataColumn = MyTable.Columns.Add("NOM", GetType(String))
             dtCatCol.AllowDBNull = False
             dtCatCol.Unique = True
+            MyTable.PrimaryKey = New DataColumn() {dtCatCol}
 
             ' With NOM this makes 20 columns, filled from Text plus SubItems(1) through
             ' SubItems(19) in this order. Each ListView item therefore needs at least 20 subitems
@@ -387,7 +392,7 @@ Partial Public Class Form1
             If DatabaseHelper.licence = True Then
 
                 For z = 0 To LVresults.Items.Count - 1
-                    If LVresults.Items(z).Checked = True Then
+                    If LVresults.Items(z).Checked = True AndAlso MyTable.Rows.Find(LVresults.Items(z).Text) Is Nothing Then
                         MyTable.Rows.Add(LVresults.Items(z).Text, LVresults.Items(z).SubItems(1).Text, LVresults.Items(z).SubItems(2).Text, LVresults.Items(z).SubItems(3).Text, LVresults.Items(z).SubItems(4).Text, LVresults.Items(z).SubItems(5).Text, LVresults.Items(z).SubItems(6).Text, LVresults.Items(z).SubItems(7).Text, LVresults.Items(z).SubItems(8).Text, LVresults.Items(z).SubItems(9).Text, LVresults.Items(z).SubItems(10).Text, LVresults.Items(z).SubItems(11).Text, LVresults.Items(z).SubItems(12).Text, LVresults.Items(z).SubItems(13).Text, LVresults.Items(z).SubItems(14).Text, LVresults.Items(z).SubItems(15).Text, LVresults.Items(z).SubItems(16).Text, LVresults.Items(z).SubItems(17).Text, LVresults.Items(z).SubItems(18).Text, LVresults.Items(z).SubItems(19).Text)
                     End If
                 Next
@@ -404,7 +409,7 @@ Partial Public Class Form1
                 End If
 
                 For z = 0 To max - 1
-                    If LVresults.Items(z).Checked = True Then
+                    If LVresults.Items(z).Checked = True AndAlso MyTable.Rows.Find(LVresults.Items(z).Text) Is Nothing Then
                         MyTable.Rows.Add(LVresults.Items(z).Text, LVresults.Items(z).SubItems(1).Text, LVresults.Items(z).SubItems(2).Text, LVresults.Items(z).SubItems(3).Text, LVresults.Items(z).SubItems(4).Text, LVresults.Items(z).SubItems(5).Text, LVresults.Items(z).SubItems(6).Text, LVresults.Items(z).SubItems(7).Text, LVresults.Items(z).SubItems(8).Text, LVresults.Items(z).SubItems(9).Text, LVresults.Items(z).SubItems(10).Text, LVresults.Items(z).SubItems(11).Text, LVresults.Items(z).SubItems(12).Text, LVresults.Items(z).SubItems(13).Text, LVresults.Items(z).SubItems(14).Text, LVresults.Items(z).SubItems(15).Text, LVresults.Items(z).SubItems(16).Text, LVresults.Items(z).SubItems(17).Text, LVresults.Items(z).SubItems(18).Text, LVresults.Items(z).SubItems(19).Text)
                     End If
                 Next
@@ -451,15 +456,15 @@ Partial Public Class Form1
                 ' An empty delay field is written back as "0", making the window start at Now(),
                 ' which only a future-dated row would satisfy.
                 txtdelai.Text = "0"
-                sql = "SELECT * FROM campagnes WHERE email LIKE ? AND ladate > Now()"
+                sql = "SELECT * FROM campagnes WHERE email = ? AND ladate > Now()"
 
             Else
 
-                sql = "SELECT * FROM campagnes WHERE email LIKE ? AND ladate > Now() - ?"
+                sql = "SELECT * FROM campagnes WHERE email = ? AND ladate > Now() - ?"
 
             End If
 
-            sql = "SELECT * FROM campagnes WHERE email LIKE ? AND ladate > Now() - ?"
+            sql = "SELECT * FROM campagnes WHERE email = ? AND ladate > Now() - ?"
 
             myCommand = New OleDbCommand(sql, OLEconnexsuivi)
             myCommand.Parameters.Add("@email", OleDbType.VarWChar).Value = If(email, "")

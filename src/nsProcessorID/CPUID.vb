@@ -6,12 +6,13 @@ Namespace nsProcessorID
             Try
                 Dim CPUId As String = ""
                 Dim objMOS As New SelectQuery("Win32_processor")
-                Dim objMOC As New ManagementObjectSearcher(objMOS)
+                Using objMOC As New ManagementObjectSearcher(objMOS), objMOCs As ManagementObjectCollection = objMOC.Get()
                 Dim objMO As ManagementObject
 
-                For Each objMO In objMOC.Get()
+                For Each objMO In objMOCs
                     CPUId = objMO("processorId").ToString()
                 Next
+                End Using
 
                 Return CPUId
 
@@ -25,12 +26,13 @@ Namespace nsProcessorID
 
             Dim SerialNumber As String = ""
             Dim objMOS As New SelectQuery("Win32_OperatingSystem")
-            Dim objMOC As New ManagementObjectSearcher(objMOS)
+            Using objMOC As New ManagementObjectSearcher(objMOS), objMOCs As ManagementObjectCollection = objMOC.Get()
             Dim objMO As ManagementObject
 
-            For Each objMO In objMOC.Get()
+            For Each objMO In objMOCs
                 SerialNumber = objMO("SerialNumber").ToString()
             Next
+            End Using
 
             Return SerialNumber
         End Function

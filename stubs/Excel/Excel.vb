@@ -3,7 +3,7 @@
 ' (Form1.8.vb Button14_Click and releaseObject). What it really does: a new workbook holds one
 ' in-memory sheet named "Feuil1" whose cells keep the values the program sets; Workbook.SaveAs
 ' writes them to the given file as UTF-8 text, one row a line (rows 1 to the last used), cells
-' separated by tabs (columns 1 to the last used). Number formats are accepted and ignored.
+' separated by tabs (columns 1 to the last used). Number and file formats are accepted and ignored.
 
 Namespace Microsoft.Office.Interop.Excel
 
@@ -56,7 +56,7 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
-        Public Sub SaveAs(Filename As Object)
+        Public Sub SaveAs(Filename As Object, Optional FileFormat As Object = Nothing)
             _sheets.Feuil1.Save(CStr(Filename))
         End Sub
 
@@ -147,5 +147,10 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public Property NumberFormat As Object
     End Class
+
+    Public Enum XlFileFormat
+        xlOpenXMLWorkbook = 51
+        xlExcel8 = 56
+    End Enum
 
 End Namespace

@@ -20,6 +20,7 @@ Namespace System.Management
     End Class
 
     Public Class ManagementObjectSearcher
+        Implements IDisposable
         Private ReadOnly _query As SelectQuery
 
         Public Sub New(query As SelectQuery)
@@ -68,10 +69,14 @@ Namespace System.Management
             Next
             Return edx.ToString("X8") & eax.ToString("X8")
         End Function
+
+        ' Nothing to release: the answers are read from files at Get.
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
     End Class
 
     Public Class ManagementObjectCollection
-        Implements IEnumerable
+        Implements IEnumerable, IDisposable
 
         Private ReadOnly _items As ManagementObject()
 
@@ -82,6 +87,9 @@ Namespace System.Management
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return _items.GetEnumerator()
         End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
     End Class
 
     Public Class ManagementObject

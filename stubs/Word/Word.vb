@@ -8,10 +8,11 @@
 ' Path.GetTempPath()\fusion-<yyyyMMdd-HHmmss-fff>.txt and prints "Publipostage: <path>" on the
 ' console: the main text once per record of a ";"-separated .csv source with a header row (field
 ' names matched to header names case-insensitively), or once with the «NAME» placeholders left
-' when no readable .csv source was opened. Formatting (paper, indents, alignment) is only stored.
+' when the source opened is not a readable .csv; with no source opened at all it throws, as Word
+' does. Formatting (paper, indents, alignment) is only stored.
 ' Records are separated by a line of dashes. For labels, MailingLabel.CreateNewDocument puts the
 ' AutoText layout back as the active document's text and the label name heads the output.
-' Documents are never shown or saved; Visible, Saved and Close only keep Word's calls working.
+' Documents are never shown or saved; Visible, Saved, Close and Quit only keep Word's calls working.
 
 Imports System.Globalization
 Imports System.Runtime.InteropServices
@@ -63,6 +64,10 @@ Namespace Microsoft.Office.Interop.Word
         Public Function CentimetersToPoints(Centimeters As Single) As Single
             Return Centimeters * 72.0F / 2.54F
         End Function
+
+        ' Nothing to close or release: documents only live in memory.
+        Public Sub Quit(Optional SaveChanges As Object = Nothing, Optional OriginalFormat As Object = Nothing, Optional RouteDocument As Object = Nothing)
+        End Sub
     End Class
 
     Public Class Documents
@@ -308,6 +313,7 @@ Namespace Microsoft.Office.Interop.Word
 
         ' Writes the merged text file (see the note at the top of this file).
         Public Sub Execute(Optional Pause As Object = Nothing)
+            If _dataSource Is Nothing Then Throw New InvalidOperationException("This method or property is not available because the current mail merge main document needs a data source.")
             Dim records As List(Of Dictionary(Of String, String)) = ReadCsvRecords(_dataSource)
             Dim output As New StringBuilder()
             If LabelName IsNot Nothing Then

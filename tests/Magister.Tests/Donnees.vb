@@ -21,6 +21,12 @@ Public Module Donnees
         Return String.Join(",", f.LVresults.Items.Cast(Of ListViewItem).Select(Function(i) i.Text.Split(" "c)(0)).OrderBy(Function(s) s))
     End Function
 
+    ' The last search's e-mail and website counters (Form1's mails and urls), as "mails/urls".
+    Public Function Compteurs(ByVal f As Magister.Form1) As String
+        Dim champ = Function(nom As String) f.GetType.GetField(nom, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
+        Return champ("mails") & "/" & champ("urls")
+    End Function
+
     ' Opens a fresh window on the directory, runs the search and gives the names found.
     Public Function Chercher(ByVal preparer As Action(Of Magister.Form1)) As String
         Appli.Neuf()

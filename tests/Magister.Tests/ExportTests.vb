@@ -47,6 +47,10 @@ Public Class ExportTests
         Assert.Equal(8, texte.Length)
         Assert.Equal("Societe2" & vbTab & "2 rue Haute" & vbTab & "75002", String.Join(vbTab, texte(2).Split(vbTab(0)).Take(3)))
         Ui.Run(Sub() f.chkexcel.Checked = False)
+        ' A cancelled save writes no workbook, not even over the last export.
+        Ui.Run(Sub() Ui.Cliquer(f.Button14))
+        Assert.Equal("Opération abandonnée.", Ui.Dernier())
+        Assert.Equal(texte, File.ReadAllLines(Path.Combine(Appli.Docs(), "export.txt")))
         Dim tableur = Exporter(f, f.Button14, "export.xlsx")
         Assert.Equal(8, tableur.Length)
         Assert.Equal("NOM", tableur(0).Split(vbTab(0))(0))

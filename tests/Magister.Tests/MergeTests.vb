@@ -25,9 +25,9 @@ Public Class MergeTests
                End Sub)
     End Sub
 
-    ' Searches the directory, exports the results to CSV (the default source of the merge), then
-    ' clicks the merge button and gives the merged text.
-    Private Function Fusionner(ByVal licence As Boolean, ByVal bouton As Func(Of Magister.Form1, Button)) As String
+    ' Searches the directory, exports the results to CSV or text (the default source of the
+    ' merge), then clicks the merge button and gives the merged text, or "" when none was written.
+    Private Function Fusionner(ByVal licence As Boolean, ByVal bouton As Func(Of Magister.Form1, Button), Optional ByVal source As String = "source.csv") As String
         Appli.Neuf()
         Annuaire()
         Dim f = Appli.Ouvrir()
@@ -37,16 +37,16 @@ Public Class MergeTests
                    Cocher(f.LVdept, "75")
                    Ui.Cliquer(f.Button6)
                    Magister.DatabaseHelper.licence = True
-                   Ui.Reponses.Enqueue(Path.Combine(Appli.Docs(), "source.csv"))
-                   Ui.Cliquer(f.Button16)
+                   Ui.Reponses.Enqueue(Path.Combine(Appli.Docs(), source))
+                   Ui.Cliquer(If(source.EndsWith(".csv"), f.Button16, f.Button21))
                    Magister.DatabaseHelper.licence = licence
                    Ui.Montrer(f.txtentete)
                    f.txtentete.Text = "Objet : notre offre"
                    f.listavery.SelectedIndex = 0
                    Ui.Cliquer(bouton(f))
                End Sub)
-        Dim nouveau = Directory.GetFiles(Path.GetTempPath(), "fusion-*.txt").Except(avant).Single()
-        Return File.ReadAllText(nouveau)
+        Dim nouveau = Directory.GetFiles(Path.GetTempPath(), "fusion-*.txt").Except(avant).SingleOrDefault()
+        Return If(nouveau Is Nothing, "", File.ReadAllText(nouveau))
     End Function
 
     <Fact>
@@ -55,6 +55,13 @@ Public Class MergeTests
         Assert.StartsWith("Étiquettes : Avery L7160", texte)
         Assert.Contains("Dupont Plomberie" & vbCrLf & "12 rue de Rivoli" & vbCrLf & "75008  Paris", texte.Replace(vbLf, vbCrLf).Replace(vbCr & vbCrLf, vbCrLf))
         Assert.Contains("Durand Bois", texte)
+    End Sub
+
+    <Fact>
+    Public Sub Etiquettes_d_une_source_texte_arretees()
+        Assert.Equal("", Fusionner(True, Function(f) f.Button4, "source.txt"))
+        Assert.Equal("format en cours de construction (txt)", Ui.Dernier())
+        Assert.Empty(Db.Lignes("SELECT proc FROM errors"))
     End Sub
 
     <Fact>
@@ -74,11 +81,10 @@ Public Class MergeTests
     End Sub
 
     <Fact>
-    Public Sub Sans_licence_pas_de_source_ouverte()
-        Dim texte = Fusionner(False, Function(f) f.Button15)
-        Assert.Contains("Activez la licence", Ui.Messages)
-        Assert.Contains("«NOM»", texte)
-        Assert.DoesNotContain("Dupont", texte)
+    Public Sub Sans_licence_pas_de_fusion()
+        Assert.Equal("", Fusionner(False, Function(f) f.Button15))
+        Assert.Equal("Activez la licence", Ui.Dernier())
+        Assert.Empty(Db.Lignes("SELECT proc FROM errors"))
     End Sub
 
     <Fact>

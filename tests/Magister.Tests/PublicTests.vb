@@ -5,7 +5,8 @@ Public Class PublicTests
     Public Sub Rapport_d_erreur_statistiques_et_suppression_d_un_mail()
         Appli.Neuf()
         Db.Fiche("A", "1 rue A", "75001", "Paris", "0100000001", "", "perdu@exemple.fr", "", "Plombiers")
-        Db.Exec("INSERT INTO telsmails (tel, site, email) VALUES ('0100000001', 'a.fr', 'perdu@exemple.fr'), ('0100000002', 'b.fr', 'garde@exemple.fr')")
+        Db.Fiche("B", "2 rue B", "75002", "Paris", "0100000003", "", "toutperdu@exemple.fr", "", "Plombiers")
+        Db.Exec("INSERT INTO telsmails (tel, site, email) VALUES ('0100000001', 'a.fr', 'perdu@exemple.fr'), ('0100000002', 'b.fr', 'garde@exemple.fr'), ('0100000003', 'c.fr', 'toutperdu@exemple.fr')")
         Ui.Run(Sub()
                    Magister.DatabaseHelper.auth = ""
                    Magister.DatabaseHelper.error_rapport("essai", "l'erreur ""citée""")
@@ -14,8 +15,9 @@ Public Class PublicTests
                End Sub)
         Assert.Equal({"|essai|l'erreur ""citée""|Version 1.0.0.0"}, Db.Lignes("SELECT auth, proc, message, verlog FROM errors"))
         Assert.Equal({"Magister||export"}, Db.Lignes("SELECT log, cle, action FROM actions"))
-        Assert.Equal({"garde@exemple.fr"}, Db.Lignes("SELECT email FROM telsmails"))
-        Assert.Equal({""}, Db.Lignes("SELECT mail FROM data"))
+        ' Only this address goes, not another one that holds it.
+        Assert.Equal({"garde@exemple.fr", "toutperdu@exemple.fr"}, Db.Lignes("SELECT email FROM telsmails ORDER BY email"))
+        Assert.Equal({"", "toutperdu@exemple.fr"}, Db.Lignes("SELECT mail FROM data ORDER BY mail"))
     End Sub
 
     <Fact>

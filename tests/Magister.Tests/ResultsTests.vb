@@ -30,8 +30,11 @@ Public Class ResultsTests
                    f.LVresults.Items(0).Checked = False
                    Ui.Cliquer(f.Button35)
                    Assert.Equal(1, f.LVresults.CheckedItems.Count)
-                   ' Check or uncheck the rows whose column holds a text (here the city).
+                   ' Check or uncheck the rows whose column holds a text (here the city), once a
+                   ' column is chosen.
                    Ui.Cliquer(f.Button9)
+                   Ui.Cliquer(f.btncocher)
+                   Assert.Equal("Choisissez une colonne", Ui.Dernier())
                    f.cmbentete.SelectedIndex = 3
                    f.txtcontenant.Text = "paris"
                    Ui.Cliquer(f.btncocher)
@@ -135,6 +138,8 @@ Public Class ResultsTests
                    Ui.Cliquer(f.btimport)
                    Assert.Equal("Delta,Gamma", Noms(f))
                    Assert.Equal("Nantes", f.LVresults.Items(0).SubItems(3).Text)
+                   ' Short lines get a cell in every column.
+                   Assert.All(f.LVresults.Items.Cast(Of ListViewItem), Sub(i) Assert.Equal(f.LVresults.Columns.Count, i.SubItems.Count))
                    Assert.Equal(2, f.LVresults.CheckedItems.Count)
                    Assert.Equal(fichier, f.fichiertxt.Text)
                End Sub)

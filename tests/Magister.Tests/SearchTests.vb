@@ -12,6 +12,7 @@ Public Class SearchTests
         Ui.Run(Sub()
                    Assert.Same(f.TabPage2, f.TabControl1.SelectedTab)
                    Assert.Equal("1 fiches", f.CountLabel.Text)
+                   Assert.Equal("1/1", Compteurs(f))
                    Assert.Equal({"Dupont Plomberie", "12 rue de Rivoli", "75008", "Paris", "0145000001", "0145000002", "", "dupont@exemple.fr", "www.dupont.fr", "Plombiers"}, f.LVresults.Items(0).SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text))
                End Sub)
     End Sub
@@ -78,6 +79,7 @@ Public Class SearchTests
                    f.txtcprech.Text = "75008;13"
                    Ui.Touche(f.txtcprech, Keys.Enter)
                    Assert.Equal("Dupont,Petit", Noms(f))
+                   Assert.Equal("1/2", Compteurs(f))
                    Assert.Equal(0, f.LVdept.CheckedItems.Count)
                    Ui.Cliquer(f.Button24)
                    Assert.Contains("75008;441;56000", Ui.Dernier())
@@ -96,6 +98,28 @@ Public Class SearchTests
                                            If cps.Length = 1 Then Cocher(f.LVdept, "75")
                                            f.txtcprech.Text = cps
                                        End Sub))
+    End Sub
+
+    <Fact>
+    Public Sub Recherche_en_echec_signalee_et_bouton_rendu()
+        ' The table is out of reach during the department search, then the postal code search.
+        For Each cps In {"", "75"}
+            Dim f As Magister.Form1 = Nothing
+            Try
+                Chercher(Sub(x)
+                             f = x
+                             Cocher(x.CategoryList, "Plombiers")
+                             Cocher(x.LVdept, "75")
+                             x.txtcprech.Text = cps
+                             Db.Exec("RENAME TABLE data TO data_hs")
+                         End Sub)
+            Finally
+                Db.Exec("RENAME TABLE data_hs TO data")
+            End Try
+            Assert.Contains("data", Ui.Dernier())
+            Ui.Run(Sub() Assert.True(f.Button6.Enabled))
+            Assert.Equal("Closed", Magister.DatabaseHelper.conn.State.ToString())
+        Next
     End Sub
 
     <Fact>
@@ -257,6 +281,11 @@ Public Class SearchTests
                    Ui.Reponses.Enqueue(fichier)
                    Ui.Cliquer(f.Btnenrdepts)
                    Assert.Contains("ouest", f.Cmbdepts.Items.Cast(Of String))
+                   ' A typed name that is no saved selection deletes nothing.
+                   f.Cmbdepts.Text = "nord"
+                   Ui.Cliquer(f.Btnpoubdept)
+                   Assert.Contains("ouest", f.Cmbdepts.Items.Cast(Of String))
+                   Assert.True(File.Exists(fichier))
                    f.LVdept.Items(0).Checked = True
                    f.Cmbdepts.SelectedItem = "ouest"
                    Assert.Equal({"29", "56"}, f.LVdept.CheckedItems.Cast(Of ListViewItem).Select(Function(i) i.Text))
