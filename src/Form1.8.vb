@@ -130,7 +130,7 @@ Partial Public Class Form1
             If saveFileDialog2.ShowDialog() = DialogResult.OK Then
                 SessionState.fichier = saveFileDialog2.FileName
 
-            xlWkBk.SaveAs(SessionState.fichier, If(LCase(Path.GetExtension(SessionState.fichier)) = ".xls", Excel.XlFileFormat.xlExcel8, Excel.XlFileFormat.xlOpenXMLWorkbook))
+                xlWkBk.SaveAs(SessionState.fichier, If(LCase(Path.GetExtension(SessionState.fichier)) = ".xls", Excel.XlFileFormat.xlExcel8, Excel.XlFileFormat.xlOpenXMLWorkbook))
             End If
 
             ' References are released from the innermost object outwards, sheet, workbook,
