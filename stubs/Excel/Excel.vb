@@ -1,6 +1,6 @@
 ' STAND-IN for Microsoft.Office.Interop.Excel (the COM interop assembly of Microsoft Excel).
 ' Excel cannot be had here, so this assembly carries only the members that Magister calls
-' (Form1.8.vb Button14_Click and releaseObject). What it really does: a new workbook holds one
+' (Form1.SpreadsheetAndLetters.vb Button14_Click and releaseObject). What it really does: a new workbook holds one
 ' in-memory sheet named "Feuil1" whose cells keep the values the program sets; Workbook.SaveAs
 ' writes them to the given file as UTF-8 text, one row a line (rows 1 to the last used), cells
 ' separated by tabs (columns 1 to the last used). Number and file formats are accepted and ignored.

@@ -1,6 +1,7 @@
 ' STAND-IN for Microsoft.Office.Interop.Word (the COM interop assembly of Microsoft Word).
 ' Word cannot be had here, so this assembly carries only the members that Magister calls
-' (Form1.vb, Form1.7.vb Button4_Click, Form1.8.vb Button15_Click/InsertLines, Form1.9.vb
+' (Form1.vb, Form1.CountersAndLabels.vb Button4_Click, Form1.SpreadsheetAndLetters.vb
+' Button15_Click/InsertLines, Form1.EnvelopesAndMailing.vb
 ' Button17_Click). What it really does: it is a plain text word processor. Each document keeps
 ' the text and merge fields in the order the program types them (TypeText, TypeParagraph,
 ' InsertDateTime and MailMerge.Fields.Add all append to the active document); a merge field is
