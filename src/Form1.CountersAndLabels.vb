@@ -44,7 +44,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub Button12_Click_1(ByVal sender As Object, ByVal e As EventArgs) Handles Button12.Click
+    Private Sub Button12_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button12.Click
         txtcprech.Text = ""
     End Sub
 

@@ -315,7 +315,7 @@ Partial Public Class Form1
         Suppr_doublons()
     End Sub
     
-    Private Sub Button35_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btnhelpbutineur.Click
+    Private Sub Btnhelpbutineur_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btnhelpbutineur.Click
         MsgBox("Les emails que vous allez collecter dans cette table sont immédiatement disponibles dans l'onglet Exporter. Par contre, pour conserver une bonne fluidité des résultats, ces emails ne seront disponibles que le lendemain dans notre base de données.")
     End Sub
     
@@ -353,7 +353,7 @@ Partial Public Class Form1
     End Sub
     
     'cocher/décocher
-    Private Sub Button35_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button35.Click
+    Private Sub Button35_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button35.Click
         Try
             ' Inverts the check on every row. The label then shows the total row count, not the
             ' checked count that comptagegrille computes.

@@ -622,7 +622,7 @@ Partial Public Class Form1
       fini()
       sortColumn = 0
       CategoryList.Sorting = SortOrder.Ascending
-      ' Sorting starts ascending on column 0, which is the state LV1_ColumnClick toggles from.
+      ' Sorting starts ascending on column 0, which is the state CategoryList_ColumnClick toggles from.
       CategoryList.Sort()
       If licence = False Then
         MsgBox("N'oubliez pas que vous devez lancer Magister en tant qu'administrateur" & vbCrLf &
@@ -687,7 +687,7 @@ Partial Public Class Form1
   End Sub
 
   '_________________________________________________________________________________________________________________________
-  Private Sub LV1_ColumnClick(sender As Object, e As ColumnClickEventArgs) Handles CategoryList.ColumnClick
+  Private Sub CategoryList_ColumnClick(sender As Object, e As ColumnClickEventArgs) Handles CategoryList.ColumnClick
     ' Any error in the sort is skipped by On Error Resume Next, so a click never raises.
     On Error Resume Next
     ' The click waits until BackgroundWorker1 is idle before the list is reordered.

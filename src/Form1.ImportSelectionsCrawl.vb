@@ -375,11 +375,11 @@ Partial Public Class Form1
         End Select
     End Sub
 
-    Private Sub Button30_Click(sender As Object, e As EventArgs) Handles btnaidetables.Click
+    Private Sub btnaidetables_Click(sender As Object, e As EventArgs) Handles btnaidetables.Click
         Process.Start("https://www.directory-help.example/aidetables.php")
     End Sub
 
-    Private Sub Button30_Click_1(sender As Object, e As EventArgs) Handles Button30.Click
+    Private Sub Button30_Click(sender As Object, e As EventArgs) Handles Button30.Click
         Button6_Click(sender, e)
     End Sub
 
@@ -439,12 +439,12 @@ Partial Public Class Form1
         Dim t As Integer
         If cmbentete.SelectedIndex < 0 Then MsgBox("Choisissez une colonne") : Exit Sub
         attente()
-        For col = 0 To LVresults.Items.Count - 1
+        For ligne = 0 To LVresults.Items.Count - 1
             ' The match is a case-insensitive substring test. With an empty txtcontenant, InStr
             ' returns 1 for any non-empty cell, so every row whose cell in that column has text is
             ' checked.
-            If InStr(LVresults.Items(col).SubItems(cmbentete.SelectedIndex).Text, txtcontenant.Text, vbTextCompare) Then
-                LVresults.Items(col).Checked = True
+            If InStr(LVresults.Items(ligne).SubItems(cmbentete.SelectedIndex).Text, txtcontenant.Text, vbTextCompare) Then
+                LVresults.Items(ligne).Checked = True
             End If
         Next
         fini()
@@ -455,9 +455,9 @@ Partial Public Class Form1
         Dim t As Integer
         If cmbentete.SelectedIndex < 0 Then MsgBox("Choisissez une colonne") : Exit Sub
         attente()
-        For col = 0 To LVresults.Items.Count - 1
-            If InStr(LVresults.Items(col).SubItems(cmbentete.SelectedIndex).Text, txtcontenant.Text, vbTextCompare) Then
-                LVresults.Items(col).Checked = False
+        For ligne = 0 To LVresults.Items.Count - 1
+            If InStr(LVresults.Items(ligne).SubItems(cmbentete.SelectedIndex).Text, txtcontenant.Text, vbTextCompare) Then
+                LVresults.Items(ligne).Checked = False
             End If
         Next
         fini()

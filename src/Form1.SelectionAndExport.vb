@@ -150,7 +150,7 @@ Partial Public Class Form1
     ''' ItemCheck fires before the check state changes, so Checked still holds the old value and
     ''' CheckedItems still holds the old count.
     ''' </summary>
-    Private Sub LV1_ItemCheck(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ItemCheckEventArgs) Handles CategoryList.ItemCheck
+    Private Sub CategoryList_ItemCheck(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ItemCheckEventArgs) Handles CategoryList.ItemCheck
 
         If resetlist = False Then
             ' Currently checked means it is about to be unchecked, so the sort key becomes "1".

@@ -11,15 +11,6 @@ Partial Public Class Form1
 
     Private Sub Button14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button14.Click
 
-        Dim chien As String
-
-        If chkexcel.Checked = True Then
-            chien = "'"
-        Else
-            chien = ""
-        End If
-
-
         ' Items(0) later supplies the column count for the header and every row, so an empty list
         ' must leave before Excel is started.
         If LVresults.Items.Count = 0 Then
