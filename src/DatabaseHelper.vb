@@ -112,7 +112,7 @@ Module DatabaseHelper
         Dim read As MySqlDataReader = cmd.ExecuteReader
         If read.HasRows Then
             While read.Read
-                msg = read.GetString(0).ToString
+                msg = read.GetString(0)
             End While
         End If
         read.Close()
@@ -134,7 +134,6 @@ Module DatabaseHelper
                 Form1.LVREG.Items.Clear()
             End If
             ConnectDatabase()
-            SessionState.query = ""
             ' The regexp is unanchored, so any label containing C followed by a digit is excluded,
             ' as are empty labels and those containing '?'.
             SessionState.query = "SELECT libelle FROM cat WHERE libelle not regexp 'C[0-9]' and libelle <> '' and libelle NOT LIKE '%?%' ORDER BY libelle asc"
@@ -153,7 +152,6 @@ Module DatabaseHelper
             ' Category count, equal to the number of rows loaded.
             nbrecat = i
             DisconnectDatabase()
-            i = 0
             ' Department codes 01 to 98, zero-padded by Format, e.g. 5 becomes "05".
             i = 1
             While i <= 98
@@ -182,8 +180,7 @@ Module DatabaseHelper
             ' itself.
             DisconnectDatabase()
             error_rapport(Reflection.MethodBase.GetCurrentMethod.Name, Err.Number & " : " & ex.Message)
-            Dim erreur = Err.Number
-            Select Case erreur
+            Select Case Err.Number
                 ' Only this error number shows the unavailable-database message; every other error
                 ' is only reported.
                 Case -2147467259

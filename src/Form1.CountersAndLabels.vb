@@ -148,8 +148,7 @@ Partial Public Class Form1
             DisconnectDatabase()
             ' The report joins the method name, Err.Number, Erl and the line of the frame that
             ' threw; that line number is 0 unless debug symbols ship with the program.
-            Dim stackTrace As New StackTrace(True)
-            stackTrace = New StackTrace(ex, True)
+            Dim stackTrace As New StackTrace(ex, True)
             error_rapport(System.Reflection.MethodInfo.GetCurrentMethod.Name, Err.Number & " ligne: " & Erl() & " stackline: " & stackTrace.GetFrame(0).GetFileLineNumber().ToString & " : " & ex.Message)
         End Try
     End Sub
@@ -336,8 +335,7 @@ Partial Public Class Form1
                 MsgBox("Si le document Word ne s'affiche pas en pleine page, surveillez l'icone de la barre de tache.")
                 stats("etiq")
             Catch ex As Exception
-                Dim stackTrace As New StackTrace(True)
-                stackTrace = New StackTrace(ex, True)
+                Dim stackTrace As New StackTrace(ex, True)
                 error_rapport(System.Reflection.MethodInfo.GetCurrentMethod.Name, Err.Number & " ligne: " & Erl() & " stackline: " & stackTrace.GetFrame(0).GetFileLineNumber().ToString & " : " & ex.Message)
                 ' This message text is how CreateObject fails when no Word COM server is
                 ' registered.

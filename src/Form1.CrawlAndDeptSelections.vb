@@ -98,7 +98,7 @@ Partial Public Class Form1
             If InStr(WB4.Document.Links(i).GetAttribute("href"), "xls") Then Continue For
             If InStr(WB4.Document.Links(i).GetAttribute("href"), ".js") Then Continue For
             If InStr(WB4.Document.Links(i).GetAttribute("href"), ".css") Then Continue For
-            addunique(WB4.Document.Links(i).GetAttribute("href").ToString, list1)
+            addunique(WB4.Document.Links(i).GetAttribute("href"), list1)
         Next
         email = Regex.Match(WB4.DocumentText, "([a-zA-Z0-9_\-\.]+)@[a-z0-9-]+(\.[a-z0-9-]+)*(\.[a-z]{2,3})").ToString
         If InStr(email, ".png") <> 0 Then email = ""
@@ -143,7 +143,7 @@ Partial Public Class Form1
         For Each strFile As String In strFiles
             ' InStr finds the extension anywhere in the full path. Or combines the two positions
             ' as integers, which is nonzero when either text is present.
-            If InStr(1, strFile.ToString, ".sel") Or InStr(1, strFile.ToString, ".sdp") Then
+            If InStr(1, strFile, ".sel") Or InStr(1, strFile, ".sdp") Then
                 Dim file As String = IO.Path.GetFileName(strFile)
                 Debug.Print(mesdoc0 & "\" & file & " - " & SessionState.mesdocs & "\" & file)
                 If IO.File.Exists(mesdoc0 & "\" & file) Then
@@ -292,8 +292,7 @@ Partial Public Class Form1
                 End If
             End With
         Catch ex As Exception
-            Dim st As New StackTrace(True)
-            st = New StackTrace(ex, True)
+            Dim st As New StackTrace(ex, True)
             ' Reports the method name, the error number, Erl (0 when lines carry no numbers) and
             ' the file line of the top frame of the exception's trace.
             DatabaseHelper.error_rapport(MethodBase.GetCurrentMethod().Name, Err.Number & " ligne: " & Erl() & " stackline: " & st.GetFrame(0).GetFileLineNumber().ToString & " : " & ex.Message)
@@ -364,8 +363,7 @@ Partial Public Class Form1
                 End If
             Next
         Catch ex As Exception
-            Dim st As New StackTrace(True)
-            st = New StackTrace(ex, True)
+            Dim st As New StackTrace(ex, True)
             DatabaseHelper.error_rapport(MethodBase.GetCurrentMethod().Name, Err.Number & " ligne: " & Erl() & " stackline: " & st.GetFrame(0).GetFileLineNumber().ToString & " : " & ex.Message)
         Finally
             CountLabel.Text = LVresults.Items.Count & " fiches"

@@ -8,7 +8,7 @@ Partial Public Class Form1
     ' adresses, tels, faxs, mails and urls are shared counters; they are zeroed before any early
     ' exit so each search starts from zero. p is the index of the row being added; since the list
     ' is cleared before any row is added, p always equals the index of the item just added.
-    Dim ix, p, ii As Integer
+    Dim p, ii As Integer
     Dim d() As String
     Try
       adresses = 0
@@ -66,11 +66,9 @@ Partial Public Class Form1
 
         ConnectDatabase()
 
-        Dim item As ListViewItem
         Dim reader As MySqlDataReader
         Application.DoEvents()
         Dim nom As String
-        Dim air2, sla, air, air3 As String
         Dim mySelectQuery As New MySqlCommand(query, conn)
         ' Only the start date is passed as a parameter; the clause text and today's date are
         ' already part of the query string.
@@ -187,10 +185,9 @@ Partial Public Class Form1
       CountLabel.Text = LVresults.Items.Count & " fiches"
     Catch ex As Exception
       DisconnectDatabase()
-      Dim st1 As New StackTrace(True)
       ' StackTrace built from the exception points at the frame that threw, so frame 0 gives the
       ' line number reported to error_rapport.
-      st1 = New StackTrace(ex, True)
+      Dim st1 As New StackTrace(ex, True)
       error_rapport(System.Reflection.MethodBase.GetCurrentMethod.Name, Err.Number & " ligne: " & Erl() & " stackline: " & st1.GetFrame(0).GetFileLineNumber().ToString() & " : " & ex.Message)
 
       ' Any failure here is reported to the user as a criteria problem, whatever its real cause;
@@ -217,12 +214,8 @@ Partial Public Class Form1
   '_________________________________________________________________________________________________________________________
   Private Sub remplit_rechtel()
 
-    Dim item As ListViewItem
-    Dim reader As MySqlDataReader
     Dim p As Integer
     Dim nom As String
-    Dim air2, sla, air, air3 As String
-    Dim ix As Integer
     adresses = 0
     tels = 0
     faxs = 0
@@ -321,12 +314,8 @@ Partial Public Class Form1
   '_________________________________________________________________________________________________________________________
   Private Sub remplit_rechfax()
 
-    Dim item As ListViewItem
-    Dim reader As MySqlDataReader
     Dim p As Integer
     Dim nom As String
-    Dim air2, sla, air, air3 As String
-    Dim ix As Integer
     adresses = 0
     tels = 0
     faxs = 0
@@ -414,12 +403,8 @@ Partial Public Class Form1
   '_________________________________________________________________________________________________________________________
   Private Sub remplit_rechmail()
 
-    Dim item As ListViewItem
-    Dim reader2 As MySqlDataReader
     Dim p As Integer
     Dim nom As String
-    Dim air2, sla, air, air3 As String
-    Dim ix As Integer
     adresses = 0
     tels = 0
     faxs = 0
@@ -580,7 +565,7 @@ Partial Public Class Form1
       ' item whose text matches exactly, and lines with no match are ignored.
       If System.IO.File.Exists(mesdocs & "\depts.txt") = True Then
         Using reader As System.IO.StreamReader = New System.IO.StreamReader(mesdocs & "\depts.txt", System.Text.Encoding.Unicode)
-          Dim fich, fich2 As String
+          Dim fich As String
           Dim a As Integer
           Do While reader.Peek() > -1
             fich = reader.ReadLine()
@@ -601,7 +586,7 @@ Partial Public Class Form1
       decocherrubriques()
       If System.IO.File.Exists(mesdocs & "\rubs.txt") = True Then
         Using reader As New System.IO.StreamReader(mesdocs & "\rubs.txt", System.Text.Encoding.Unicode)
-          Dim fich, fich2 As String
+          Dim fich As String
           Dim a As Integer
           Do While reader.Peek() > -1
             fich = reader.ReadLine()
@@ -651,14 +636,12 @@ Partial Public Class Form1
       ' The connection is released at the end of loading, on the path where no exception occurred.
       DisconnectDatabase()
     Catch ex As Exception
-      Dim st1 As New StackTrace(True)
-      st1 = New StackTrace(ex, True)
+      Dim st1 As New StackTrace(ex, True)
       error_rapport(System.Reflection.MethodBase.GetCurrentMethod.Name, Err.Number & " ligne: " & Erl() & " stackline: " & st1.GetFrame(0).GetFileLineNumber().ToString() & " : " & ex.Message)
 
       ' Only the connector's closed-connection message gets a user prompt; every other error is
       ' logged by error_rapport and then left silently, with Finally still restoring the cursor.
-      Dim bbj As String = Err.Description
-      Select Case bbj
+      Select Case Err.Description
         Case "Connection must be valid and open."
           MsgBox(Err.Number & ": Vérifiez votre connexion et/ou vos autorisations")
         Case Else
@@ -727,7 +710,6 @@ Partial Public Class Form1
       Exit Sub
     End If
     attente()
-    Dim tout, part As String
     trouveok = False
     ' The keyword is lowercased in the text box itself; CompareMethod.Text already makes the match
     ' case-insensitive.

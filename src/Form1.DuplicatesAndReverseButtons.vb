@@ -66,14 +66,13 @@ Modifliste:
         Me.LVresults.Sort()
         ' Lets the form repaint after the sort and before the long nested loop.
         Application.DoEvents()
-        Dim item1 As New ListViewItem
+        Dim item1 As ListViewItem
         For Each item1 In Me.LVresults.Items
             ' For Each visits rows in index order, so after this increment cpt - 1 is the current
             ' row's own index.
             cpt = cpt + 1
             If cpt < ProgressBar1.Maximum Then ProgressBar1.Value = cpt
             Dim cpt1 As Integer = 0
-            Dim p As Integer = cpt
             ' Starts at the row itself. A checked current row is therefore its own first match,
             ' and the next checked row with the same key is the second match.
             For pos1 = cpt - 1 To LVresults.Items.Count - 1
@@ -97,12 +96,11 @@ Modifliste:
         Me.LVresults.ListViewItemSorter = New ListViewItemComparer(2, LVresults.Sorting)
         Me.LVresults.Sort()
         Application.DoEvents()
-        Dim item1 As New ListViewItem
+        Dim item1 As ListViewItem
         For Each item1 In Me.LVresults.Items
             cpt = cpt + 1
             If cpt < ProgressBar1.Maximum Then ProgressBar1.Value = cpt
             Dim cpt1 As Integer = 0
-            Dim p As Integer = cpt
             For pos1 = cpt - 1 To LVresults.Items.Count - 1
                 If item1.Text & item1.SubItems(2).Text = LVresults.Items.Item(pos1).Text & LVresults.Items.Item(pos1).SubItems(2).Text And LVresults.Items.Item(pos1).Checked = True Then
                     cpt1 = cpt1 + 1
@@ -123,7 +121,6 @@ Modifliste:
             cpt = cpt + 1
             If cpt < ProgressBar1.Maximum Then ProgressBar1.Value = cpt
             Dim cpt1 As Integer = 0
-            Dim p As Integer = cpt
             For pos1 = cpt - 1 To LVresults.Items.Count - 1
                 ' There is no emptiness test on this key, so rows with a blank subitem 4 are
                 ' duplicates of each other and only one of them survives.
@@ -147,7 +144,6 @@ Modifliste:
             cpt = cpt + 1
             If cpt < ProgressBar1.Maximum Then ProgressBar1.Value = cpt
             Dim cpt1 As Integer = 0
-            Dim p As Integer = cpt
             For pos1 = cpt - 1 To LVresults.Items.Count - 1
                 ' When chknuls is off, a blank key on the current row never matches, so rows
                 ' without a fax are all kept.
@@ -194,7 +190,6 @@ Modifliste:
             cpt = cpt + 1
             If cpt < ProgressBar1.Maximum Then ProgressBar1.Value = cpt
             Dim cpt1 As Integer = 0
-            Dim p As Integer = cpt
             For pos1 = cpt - 1 To LVresults.Items.Count - 1
                 If Me.chknuls.Checked = False Then
                     ' The email branch repeats the fax logic on subitem 7.
@@ -243,7 +238,6 @@ Modifliste:
             cpt = cpt + 1
             If cpt < ProgressBar1.Maximum Then ProgressBar1.Value = cpt
             Dim cpt1 As Integer = 0
-            Dim p As Integer = cpt
             For pos1 = cpt - 1 To LVresults.Items.Count - 1
                 If Me.chknuls.Checked = False Then
                     ' The website branch repeats the same logic on subitem 8.

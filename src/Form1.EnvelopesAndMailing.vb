@@ -157,12 +157,11 @@ Partial Public Class Form1
 
         Catch ex As Exception
 
-            Dim stackTrace As New StackTrace(True)
-            ' The trace built from the exception replaces the first one, so frame 0 is where the
+            ' The trace is built from the exception, so frame 0 is where the
             ' error was raised. Its line number is 0 when no debug symbols are present, and Erl()
             ' is 0 unless lines carry numeric labels.
-            stackTrace = New StackTrace(ex, True)
-            DatabaseHelper.error_rapport(System.Reflection.MethodInfo.GetCurrentMethod.Name, CStr(Err.Number) & " ligne: " & CStr(Erl()) & " stackline: " & stackTrace.GetFrame(0).GetFileLineNumber.ToString & " : " & ex.Message)
+            Dim stackTrace As New StackTrace(ex, True)
+            DatabaseHelper.error_rapport(System.Reflection.MethodInfo.GetCurrentMethod.Name, Err.Number & " ligne: " & Erl() & " stackline: " & stackTrace.GetFrame(0).GetFileLineNumber.ToString & " : " & ex.Message)
 
             ' InStr returns the match position, and any non-zero position counts as True.
             If InStr(ex.Message, "Cannot create ActiveX") Then
@@ -355,7 +354,7 @@ Partial Public Class Form1
 
             Cursor.Current = Cursors.WaitCursor
 
-            Dim z As Integer, nomfich As String = ""
+            Dim z As Integer
             Dim MyTable As New DataTable("liste")   'crée nouvelle data table
 
             ' NOM is unique and non-null, and the table's key, so a checked row whose name is
@@ -489,10 +488,9 @@ Partial Public Class Form1
 
         Catch ex As Exception
 
-            Dim stackTrace As New StackTrace(True)
-            stackTrace = New StackTrace(ex, True)
+            Dim stackTrace As New StackTrace(ex, True)
             ' The SQL text is appended to the log message so the failing query can be seen.
-            DatabaseHelper.error_rapport(System.Reflection.MethodInfo.GetCurrentMethod.Name, CStr(Err.Number) & " ligne: " & CStr(Erl()) & " stackline: " & stackTrace.GetFrame(0).GetFileLineNumber.ToString & " : " & ex.Message & " " & sql)
+            DatabaseHelper.error_rapport(System.Reflection.MethodInfo.GetCurrentMethod.Name, Err.Number & " ligne: " & Erl() & " stackline: " & stackTrace.GetFrame(0).GetFileLineNumber.ToString & " : " & ex.Message & " " & sql)
 
         Finally
 

@@ -78,8 +78,7 @@ Partial Public Class Form1
             Catch ex As Exception
                 ' The frame-0 line number is taken from the exception's own stack trace, so the
                 ' report points at the line that threw.
-                Dim st As New StackTrace(True)
-                st = New StackTrace(ex, True)
+                Dim st As New StackTrace(ex, True)
                 error_rapport(Reflection.MethodInfo.GetCurrentMethod.Name, Err.Number & " ligne: " & Erl() & " stackline: " & st.GetFrame(0).GetFileLineNumber().ToString() & " : " & ex.Message)
 
             Finally
@@ -159,7 +158,6 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub memorise_rubs()
         Dim i As Integer
-        Dim rub As String = ""
         Using fic As New StreamWriter(mesdocs & "\rubs.txt", False, System.Text.Encoding.Unicode)
             For i = 0 To CategoryList.CheckedItems.Count - 1
                 If CategoryList.CheckedItems(i).Checked Then
@@ -174,7 +172,6 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub memorise_depts()
         Dim i As Integer
-        Dim dept As String = ""
         Using fic As New StreamWriter(mesdocs & "\depts.txt", False, System.Text.Encoding.Unicode)
             For i = 0 To LVdept.CheckedItems.Count - 1
                 If LVdept.CheckedItems(i).Checked Then
@@ -333,10 +330,10 @@ Partial Public Class Form1
         ' Each tick, adresses4 grows by adresses4/8640, that is 1440×6. For 86400, it adds 10 and
         ' gives "86 410". The other counters grow by a share of the already-updated adresses4: the
         ' same share for adresses3, a half for adresses2 and an eighth for adresses1.
-        adresses4 = Format(CInt(CInt(adresses4) + CInt(adresses4) / 1440 / 6), "# ### ###").ToString
-        adresses3 = Format(CInt(CInt(adresses3) + CInt(adresses4) / 1440 / 6), "# ### ###").ToString
-        adresses2 = Format(CInt(CInt(adresses2) + CInt(adresses4) / 1440 / 6 / 2), "# ### ###").ToString
-        adresses1 = Format(CInt(CInt(adresses1) + CInt(adresses4) / 1440 / 6 / 8), "# ### ###").ToString
+        adresses4 = Format(CInt(CInt(adresses4) + CInt(adresses4) / 1440 / 6), "# ### ###")
+        adresses3 = Format(CInt(CInt(adresses3) + CInt(adresses4) / 1440 / 6), "# ### ###")
+        adresses2 = Format(CInt(CInt(adresses2) + CInt(adresses4) / 1440 / 6 / 2), "# ### ###")
+        adresses1 = Format(CInt(CInt(adresses1) + CInt(adresses4) / 1440 / 6 / 8), "# ### ###")
 
         ' Unknown language codes fall back to the French labels.
         Select Case lang
@@ -435,8 +432,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub btncocher_Click(sender As Object, e As EventArgs) Handles btncocher.Click
-        Dim col As Integer
-        Dim t As Integer
+        Dim ligne As Integer
         If cmbentete.SelectedIndex < 0 Then MsgBox("Choisissez une colonne") : Exit Sub
         attente()
         For ligne = 0 To LVresults.Items.Count - 1
@@ -451,8 +447,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub btndecocher_Click(sender As Object, e As EventArgs) Handles btndecocher.Click
-        Dim col As Integer
-        Dim t As Integer
+        Dim ligne As Integer
         If cmbentete.SelectedIndex < 0 Then MsgBox("Choisissez une colonne") : Exit Sub
         attente()
         For ligne = 0 To LVresults.Items.Count - 1
@@ -500,9 +495,7 @@ Partial Public Class Form1
         Label8.Visible = True
         Cursor = Cursors.Default
         Dim sqlstring As String
-        Dim sqlstring2 As String
         Dim compextrait As Integer
-        Dim compextraitpage As Integer
         ConnectDatabase()
         Dim cmd As New MySqlCommand
         With cmd

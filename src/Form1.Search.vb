@@ -678,10 +678,9 @@ Partial Public Class Form1
         Catch ex As Exception
             ' Disconnects first so a failed query or read does not leave the connection open.
             DisconnectDatabase()
-            Dim st As New System.Diagnostics.StackTrace(True)
             ' GetFrame(0) of a trace built from the exception is the frame where it was thrown;
             ' its line number reads 0 when no symbol file is available.
-            st = New System.Diagnostics.StackTrace(ex, True)
+            Dim st As New System.Diagnostics.StackTrace(ex, True)
             ' The report carries the method name, Err.Number, Erl, the frame line and the message,
             ' and ends with the SQL text so the failing query can be rerun.
             error_rapport(System.Reflection.MethodBase.GetCurrentMethod().Name, Err.Number & " ligne: " & Erl() & " stackline: " & st.GetFrame(0).GetFileLineNumber().ToString & " : " & ex.Message & " : " & query)

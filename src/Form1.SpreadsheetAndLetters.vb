@@ -148,8 +148,7 @@ Partial Public Class Form1
 
             ' The second StackTrace takes its frames from the exception, so GetFrame(0) is the
             ' frame where it was thrown.
-            Dim myStackTrace As New StackTrace(True)
-            myStackTrace = New StackTrace(ex, True)
+            Dim myStackTrace As New StackTrace(ex, True)
 
             DatabaseHelper.error_rapport(Reflection.MethodBase.GetCurrentMethod().Name, Err.Number & " ligne: " & Erl() & " stackline: " & myStackTrace.GetFrame(0).GetFileLineNumber().ToString() & " : " & ex.Message)
             MsgBox(Err.Description)
@@ -180,8 +179,7 @@ Partial Public Class Form1
             While (Marshal.ReleaseComObject(obj) > 0)
             End While
         Catch ex As Exception
-            Dim myStackTrace As New StackTrace(True)
-            myStackTrace = New StackTrace(ex, True)
+            Dim myStackTrace As New StackTrace(ex, True)
             DatabaseHelper.error_rapport(Reflection.MethodBase.GetCurrentMethod().Name, Err.Number & " ligne: " & Erl() & " stackline: " & myStackTrace.GetFrame(0).GetFileLineNumber().ToString() & " : " & ex.Message)
 
         Finally
@@ -355,8 +353,7 @@ Partial Public Class Form1
 
         Catch ex As Exception
             ' Every error is logged, but only the missing-Word case shows the user a message.
-            Dim myStackTrace As New StackTrace(True)
-            myStackTrace = New StackTrace(ex, True)
+            Dim myStackTrace As New StackTrace(ex, True)
             DatabaseHelper.error_rapport(Reflection.MethodBase.GetCurrentMethod().Name, Err.Number & " ligne: " & Erl() & " stackline: " & myStackTrace.GetFrame(0).GetFileLineNumber().ToString() & " : " & ex.Message)
 
             If InStr(ex.Message, "Cannot create ActiveX") Then

@@ -50,8 +50,7 @@ Public Class Mail
             Return True
             End Using
         Catch ex As Exception
-            Dim trace As StackTrace = New StackTrace(True)
-            trace = New StackTrace(ex, True)
+            Dim trace As StackTrace = New StackTrace(ex, True)
             DatabaseHelper.error_rapport(MethodBase.GetCurrentMethod.Name, Err.Number & " ligne: " & Erl() & " stackline: " & trace.GetFrame(0).GetFileLineNumber.ToString & " : " & ex.Message)
             Return False
         Finally
@@ -90,8 +89,7 @@ Public Class Mail
             ElseIf (InStr(ex.Message, "Failure sending mail") <> 0) Then
                 Return "False"
             Else
-                Dim trace As StackTrace = New StackTrace(True)
-                trace = New StackTrace(ex, True)
+                Dim trace As StackTrace = New StackTrace(ex, True)
                 DatabaseHelper.error_rapport(MethodBase.GetCurrentMethod.Name, Err.Number & " ligne: " & Erl() & " stackline: " & trace.GetFrame(0).GetFileLineNumber.ToString & " : " & ex.Message)
                 Return "False"
             End If
@@ -150,8 +148,7 @@ Public Class Mails
             ElseIf (InStr(ex.Message, "Failure sending mail") <> 0) Then
                 Return "False"
             Else
-                Dim trace As StackTrace = New StackTrace(True)
-                trace = New StackTrace(ex, True)
+                Dim trace As StackTrace = New StackTrace(ex, True)
                 DatabaseHelper.error_rapport(MethodBase.GetCurrentMethod.Name, Err.Number & " ligne: " & Erl() & " stackline: " & trace.GetFrame(0).GetFileLineNumber.ToString & " : " & ex.Message)
                 Return "False"
             End If
