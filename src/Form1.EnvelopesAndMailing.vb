@@ -163,7 +163,6 @@ Partial Public Class Form1
             Dim stackTrace As New StackTrace(ex, True)
             DatabaseHelper.error_rapport(System.Reflection.MethodInfo.GetCurrentMethod.Name, Err.Number & " ligne: " & Erl() & " stackline: " & stackTrace.GetFrame(0).GetFileLineNumber.ToString & " : " & ex.Message)
 
-            ' InStr returns the match position, and any non-zero position counts as True.
             If InStr(ex.Message, "Cannot create ActiveX") Then
                 MsgBox("Microsoft Word ne semble pas installé")
             End If

@@ -686,8 +686,6 @@ Partial Public Class Form1
             error_rapport(System.Reflection.MethodBase.GetCurrentMethod().Name, Err.Number & " ligne: " & Erl() & " stackline: " & st.GetFrame(0).GetFileLineNumber().ToString & " : " & ex.Message & " : " & query)
 
 
-            ' Throw without an argument rethrows the same exception with its original stack trace,
-            ' so the caller still sees the failure after it is logged.
             Throw
         Finally
             ' Runs on success, on Exit Sub and on the rethrow, so the wait cursor is always

@@ -146,7 +146,7 @@ Partial Public Class Form1
             If Err.Number = 429 Then MsgBox("incident sur export Excel (peut-être problème de version)" & vbCrLf & vbCrLf & "Faites votre export en fichier csv .Ce format est lu aussi par Excel") : Exit Sub
             If Err.Number = 50290 Then MsgBox("incident sur export Excel (peut-être problème de version)" & vbCrLf & vbCrLf & "Faites votre export en fichier csv .Ce format est lu aussi par Excel") : Exit Sub
 
-            ' The second StackTrace takes its frames from the exception, so GetFrame(0) is the
+            ' The StackTrace takes its frames from the exception, so GetFrame(0) is the
             ' frame where it was thrown.
             Dim myStackTrace As New StackTrace(ex, True)
 

@@ -2,30 +2,11 @@
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Fields declared with Dim at class level are Private to Form1 but shared by every method in
-    ''' all parts of the partial class. Each one keeps its value between event handlers for the life
-    ''' of the form, and numeric fields start at 0.
-    ''' </summary>
     Dim reperemouse As Integer
-    ''' <summary>
-    ''' Booleans declared without an initializer start as False.
-    ''' </summary>
     Dim arret As Boolean
-    ''' <summary>
-    ''' The single As String clause types all four names, because a Dim list gives its trailing type
-    ''' to every name that has none of its own. Each field starts as Nothing.
-    ''' </summary>
     Dim adrurl, domain, page, email As String
-    ''' <summary>
-    ''' With no As clause this field is typed Object, which compiles only with Option Strict Off.
-    ''' Members used on it are resolved late, at run time, and any value type stored in it is boxed.
-    ''' </summary>
     Dim debut
     Dim envoi As Boolean
-    ''' <summary>
-    ''' This Integer field starts at 0 until some code assigns it.
-    ''' </summary>
     Dim max As Integer
     ''' <summary>
     ''' The field holds a COM Word application reached through interop and stays Nothing until an
@@ -39,19 +20,8 @@ Partial Public Class Form1
     ''' _Document carries only the method.
     ''' </summary>
     Dim wrdDoc As Microsoft.Office.Interop.Word._Document
-    ''' <summary>
-    ''' This Boolean starts as False.
-    ''' </summary>
     Dim trouveok As Boolean
-    ''' <summary>
-    ''' This String starts as Nothing rather than as text.
-    ''' </summary>
     Dim clause As String
-    ''' <summary>
-    ''' This field and the next four are 64-bit Long counters that start at 0. A Long holds values
-    ''' well beyond the Integer limit of 2,147,483,647, so repeated increments cannot overflow in
-    ''' practice.
-    ''' </summary>
     Dim adresses As Long
     Dim tels As Long
     Dim faxs As Long
@@ -64,10 +34,6 @@ Partial Public Class Form1
     ''' </summary>
     Dim adresses1 As String = "", adresses2 As String = "", adresses3 As String = "", adresses4 As String = ""
 
-    ''' <summary>
-    ''' The container is Private and stays Nothing unless a component is created with it. Components
-    ''' added to it can be disposed together by disposing the container.
-    ''' </summary>
     Private components As System.ComponentModel.IContainer
 
     Friend WithEvents LinkLabel3 As System.Windows.Forms.LinkLabel
@@ -97,10 +63,6 @@ Partial Public Class Form1
     Friend WithEvents LangueToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents FrançaisToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents EnglishToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    ''' <summary>
-    ''' The Chinese characters in this identifier are valid Unicode letters, so the name compiles as
-    ''' written.
-    ''' </summary>
     Friend WithEvents 中文ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     ''' <summary>
     ''' DoWork runs on a thread-pool thread, so code in it must not touch controls directly.
@@ -109,10 +71,6 @@ Partial Public Class Form1
     ''' the worker is still busy throws an InvalidOperationException.
     ''' </summary>
     Friend WithEvents BackgroundWorker1 As System.ComponentModel.BackgroundWorker
-    ''' <summary>
-    ''' A ListBox Items collection holds any objects and displays each one through ToString.
-    ''' SelectedIndex is -1 when nothing is selected.
-    ''' </summary>
     Friend WithEvents listavery As System.Windows.Forms.ListBox
     Friend WithEvents Label7 As System.Windows.Forms.Label
     Friend WithEvents Label11 As System.Windows.Forms.Label
@@ -123,10 +81,6 @@ Partial Public Class Form1
     Friend WithEvents Button15 As System.Windows.Forms.Button
     Friend WithEvents chkinside As System.Windows.Forms.CheckBox
     Friend WithEvents btnchamp As System.Windows.Forms.Button
-    ''' <summary>
-    ''' Reading SelectedItem on a ComboBox returns Nothing when no entry is chosen, even if Text
-    ''' holds typed input.
-    ''' </summary>
     Friend WithEvents cbchamps As System.Windows.Forms.ComboBox
     Friend WithEvents Label12 As System.Windows.Forms.Label
     Friend WithEvents Label9 As System.Windows.Forms.Label
