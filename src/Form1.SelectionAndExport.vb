@@ -22,19 +22,19 @@ Partial Public Class Form1
         ' FormD splits each precomposed letter into its base letter followed by separate
         ' nonspacing mark characters.
         Dim normalized As String = source.Normalize(System.Text.NormalizationForm.FormD)
-        Dim checklist As New System.Text.StringBuilder()
+        Dim sansaccents As New System.Text.StringBuilder()
 
         For Each c As Char In normalized
             Dim category As UnicodeCategory = CharUnicodeInfo.GetUnicodeCategory(c)
             ' Only the combining marks are dropped; letters, digits, spaces and punctuation pass
             ' through unchanged.
             If category <> UnicodeCategory.NonSpacingMark Then
-                checklist.Append(c)
+                sansaccents.Append(c)
             End If
         Next c
         ' Recomposing to FormC rejoins any remaining sequences so the result uses the usual
         ' composed forms.
-        Return checklist.ToString.Normalize(System.Text.NormalizationForm.FormC)
+        Return sansaccents.ToString.Normalize(System.Text.NormalizationForm.FormC)
     End Function
 
 #End Region
