@@ -16,8 +16,8 @@ Partial Public Class Form1
         If licence Then
             Btndoubl.Visible = True
             LVresults.Items.Clear()
-            Dim blok As String
-            Dim blok2() As String
+            Dim ligne As String
+            Dim champs() As String
             Dim sep As String
             Dim countitem As Integer
             Dim countsoustitem As Integer
@@ -39,8 +39,8 @@ Partial Public Class Form1
                         ' The first line is read only to choose the separator and is never added
                         ' as a row: a semicolon anywhere in it selects ";", otherwise tab is used
                         ' for the whole file.
-                        blok = objStreamReader.ReadLine
-                        If InStr(blok, ";") > 0 Then
+                        ligne = objStreamReader.ReadLine
+                        If InStr(ligne, ";") > 0 Then
                             sep = ";"
                         Else
                             sep = vbTab
@@ -48,18 +48,18 @@ Partial Public Class Form1
                         Cursor = Cursors.WaitCursor
 
                         While objStreamReader.Peek() > -1
-                            blok = objStreamReader.ReadLine
+                            ligne = objStreamReader.ReadLine
                             ' The first field becomes the item text and every later field becomes
                             ' a subitem in order. For "A;B;C", the row shows A with subitems B and
-                            ' C, and UBound(blok2) is 2.
-                            blok2 = Split(blok, sep)
-                            LVresults.Items.Add(blok2(0))
-                            For countsoustitem = 0 To UBound(blok2) - 1
-                                LVresults.Items(countitem).SubItems.Add(blok2(countsoustitem + 1).ToString)
+                            ' C, and UBound(champs) is 2.
+                            champs = Split(ligne, sep)
+                            LVresults.Items.Add(champs(0))
+                            For countsoustitem = 0 To UBound(champs) - 1
+                                LVresults.Items(countitem).SubItems.Add(champs(countsoustitem + 1))
                             Next
                             ' Blank subitems follow the filled ones up to the column count, so a
                             ' short line still has a cell in every column.
-                            For countsoustitem = UBound(blok2) + 1 To LVresults.Columns.Count - 1
+                            For countsoustitem = UBound(champs) + 1 To LVresults.Columns.Count - 1
                                 LVresults.Items(countitem).SubItems.Add("")
                             Next
                             countitem = countitem + 1
@@ -103,7 +103,6 @@ Partial Public Class Form1
     Private Sub WebBrowser1_DocumentCompleted(sender As Object, e As WebBrowserDocumentCompletedEventArgs) Handles WebBrowser1.DocumentCompleted
         ' Runs on every completed page. It first checks the categories already chosen on the page,
         ' then fills and submits the search form at most once.
-        Dim quoiqui() As String = Strings.Split(motcle.Text)
         Dim c, d As Integer
         If WebBrowser1.ReadyState = Windows.Forms.WebBrowserReadyState.Complete Then
             For Each el As HtmlElement In WebBrowser1.Document.GetElementsByTagName("input")
