@@ -281,7 +281,6 @@ Partial Public Class Form1
                 OLEconnexsuivi.Open()
                 Dim myCommand As OleDbCommand
                 Dim sql As String
-                Dim myDataAdapter As OleDbDataAdapter
 
                 ' OLE DB binds ? placeholders by position, not by name, so the three
                 ' Parameters.Add calls must stay in the same order as the column list.
@@ -292,7 +291,6 @@ Partial Public Class Form1
                 ' The local timestamp stored here is what chkrows compares against Now() minus the
                 ' delay.
                 myCommand.Parameters.Add("@ladate", OleDbType.Date).Value = Now
-                myDataAdapter = New OleDbDataAdapter(myCommand)
                 myCommand.CommandType = CommandType.Text
                 myCommand.CommandText = sql
                 myCommand.ExecuteNonQuery()
@@ -358,10 +356,10 @@ Partial Public Class Form1
 
             ' NOM is unique and non-null, and the table's key, so a checked row whose name is
             ' already in the table is left out rather than added twice.
-            Dim dtCatCol As DataColumn = MyTable.Columns.Add("NOM", GetType(String))
-            dtCatCol.AllowDBNull = False
-            dtCatCol.Unique = True
-            MyTable.PrimaryKey = New DataColumn() {dtCatCol}
+            Dim dtNomCol As DataColumn = MyTable.Columns.Add("NOM", GetType(String))
+            dtNomCol.AllowDBNull = False
+            dtNomCol.Unique = True
+            MyTable.PrimaryKey = New DataColumn() {dtNomCol}
 
             ' With NOM this makes 20 columns, filled from Text plus SubItems(1) through
             ' SubItems(19) in this order. Each ListView item therefore needs at least 20 subitems
@@ -441,7 +439,6 @@ Partial Public Class Form1
         Dim sql As String = ""
         Dim nblignes As Integer
         Dim mydatareader As OleDbDataReader
-        Dim myDataAdapter As OleDbDataAdapter
 
         Try
 
@@ -469,7 +466,6 @@ Partial Public Class Form1
             ' CDbl uses the current culture and throws on non-numeric text. That error lands in
             ' the Catch and leaves the result False.
             myCommand.Parameters.Add("@delai", OleDbType.Double).Value = CDbl(txtdelai.Text)
-            myDataAdapter = New OleDbDataAdapter(myCommand)
             myCommand.CommandType = CommandType.Text
             mydatareader = myCommand.ExecuteReader
 
