@@ -1,9 +1,5 @@
-Imports System.Data.SqlClient
-Imports System.Data
 Imports MySql.Data.MySqlClient
 Imports System.Text.RegularExpressions
-Imports System.Management
-Imports System.Data.OleDb
 
 ''' <summary>
 ''' Holds the shared MySQL connection and the licence and session flags that the rest of the program

@@ -1,9 +1,5 @@
 Imports System.Text
-Imports System.Management
-Imports System.Data.OleDb
-Imports System.Security.Cryptography
 Imports System.IO
-Imports MySql.Data.MySqlClient
 Imports System.Reflection
 imports System.Text.RegularExpressions
 

@@ -1,11 +1,4 @@
-Imports System.Data.OleDb
-Imports System.Math
-Imports System.IO
-Imports System.IO.Ports
-Imports MySql.Data.MySqlClient
 Imports System.Threading
-Imports System.Collections.Generic
-Imports System.Drawing
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form

@@ -1,7 +1,4 @@
 Imports System.IO
-Imports System.ComponentModel
-Imports System.Text
-Imports Microsoft.Win32
 Imports MySql.Data.MySqlClient
 
 Partial Public Class Form1

@@ -1,6 +1,4 @@
-Imports System.Management
 Imports MySql.Data.MySqlClient
-Imports System.Reflection
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form

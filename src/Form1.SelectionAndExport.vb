@@ -1,9 +1,6 @@
-Imports System.Text
 Imports System.Globalization
 Imports System.IO
-Imports System.Management
 Imports MySql.Data.MySqlClient
-Imports System.Security
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 

@@ -1,6 +1,5 @@
 Imports System.Runtime.InteropServices
 Imports System.IO
-Imports System.Object
 Imports Microsoft.Office.Interop
 Imports Microsoft.Office.Interop.Word
 

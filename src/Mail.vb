@@ -1,12 +1,4 @@
-Imports System.Net
-Imports System.IO.Ports
-Imports System.Net.Sockets
-Imports System.Text
-Imports System.Drawing.Printing
-Imports System.Data.OleDb
 Imports System.Net.Mail
-Imports MySql.Data.MySqlClient
-Imports System.Management
 Imports System.Reflection
 Public Class Mail
     Private _Mail As MailMessage
