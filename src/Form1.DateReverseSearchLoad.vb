@@ -508,8 +508,6 @@ Partial Public Class Form1
   End Sub
   '_________________________________________________________________________________________________________________________
   Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-    ' ligne is set to a step number as loading proceeds.
-    Dim ligne As Integer = 1
 
     InitDocs()
     ' Without a network the application stops at once with End, before any settings or lists are
@@ -533,25 +531,19 @@ Partial Public Class Form1
     txtdate.Text = ""
 
     Try
-      ligne = 2
       litdata()
-      ligne = 3
       litdata2()
-      ligne = 4
       colslargeur()
-      ligne = 5
       CategoryList.Columns(0).Width = CategoryList.Width
       ' The single column of LVREG takes 93% of the control's width, and the CategoryList column
       ' takes its full width.
       LVREG.Columns(0).Width = LVREG.Width * 0.93
-      ligne = 6
 
       attente()
 
       chargerubriques()
       chargeselrub()
       chargeseldept()
-      ligne = 8
 
       ' Each option is read from the per-user VB settings store under application "Magister",
       ' section "Options"; a missing value falls back to the string "False", which CBool turns

@@ -189,7 +189,7 @@ Partial Public Class Form1
 
     Private Sub memodept()
 
-        Dim x As Integer, depts As String = ""
+        Dim x As Integer
 
         Using SWo As New System.IO.StreamWriter(SessionState.mesdocs & "\depts.txt", False, System.Text.Encoding.Unicode)
 
@@ -331,7 +331,6 @@ Partial Public Class Form1
     Private Sub dedouble()
 
         'supprime les doublons dans resultats
-        Dim OLEconnex As OleDbConnection = New OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & SessionState.mesdocs & "\tableau.accdb;Persist Security Info=False;")
 
         Try
 

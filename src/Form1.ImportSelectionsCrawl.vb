@@ -490,7 +490,6 @@ Partial Public Class Form1
         list1.Items.Clear() 'contient les urls
         Label8.Visible = True
         Cursor = Cursors.Default
-        Dim sqlstring As String
         Dim compextrait As Integer
         ConnectDatabase()
         Dim cmd As New MySqlCommand
@@ -584,7 +583,6 @@ Partial Public Class Form1
 LBLsuivant:
                     email = ""
                 End If
-                sqlstring = ""
                 page = ""
             End If
         Next
